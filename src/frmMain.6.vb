@@ -1,0 +1,559 @@
+Option Explicit On
+
+Imports Skyrim_NPC_Editor.clsTES5Mod
+
+Partial Public Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Private Sub btnCreateMod_Click(sender As Object, e As EventArgs) Handles btnCreateMod.Click
+        If cboNPCs.SelectedIndex = -1 Then
+            ShowBalloon("No NPC selected.", cboNPCs, 1500)
+            Return
+        End If
+
+        Dim CurrentNPC As clsRecord
+        Dim NewNif As clsNif
+        Dim lpIndex As Integer
+        Dim TES5Mod As clsTES5ModFile
+        Dim niffile As clsNifFile
+        Dim savefile As String
+
+        CurrentNPC = CloneCurrentNPC()
+        ' This is built before the dialog opens, so the mesh work is done even when the user
+        ' cancels.
+        NewNif = GetNewNPCNif(CurrentNPC)
+
+        For lpIndex = 0 To CurrentNPC.Fields.Count - 1
+            If CurrentNPC.Fields(lpIndex).FieldType = "EDID" Then
+                ' The first EDID field gives the default file name. If there is none, the dialog
+                ' keeps its previous name.
+                sfdSave.FileName = CStr(CurrentNPC.Fields(lpIndex).Data & ".esp")
+                Exit For
+            End If
+        Next
+
+        If sfdSave.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If NewNif IsNot Nothing Then
+                niffile = New clsNifFile
+                ' The mesh folder is placed beside the chosen .esp. For example, C:\Mods\Foo.esp
+                ' gives C:\Mods\meshes\actors\character\facegendata\facegeom\skyrim.esm\.
+                savefile = sfdSave.FileName.Remove(sfdSave.FileName.LastIndexOf("\")) & "\meshes\actors\character\facegendata\facegeom\skyrim.esm\"
+                ' CreateDirectory also creates missing parent folders and does nothing if the
+                ' folder already exists.
+                IO.Directory.CreateDirectory(savefile)
+                ' The file name is the NPC ID as eight lower-case hex digits, so ID &H0001A2B3
+                ' gives 0001a2b3.nif.
+                niffile.WriteNif(NewNif, savefile & CurrentNPC.ID.ToString("x8") & ".nif")
+            End If
+
+            TES5Mod = New clsTES5ModFile
+            ' FileMode.Create overwrites an existing file of the same name.
+            TES5Mod.TES5ModStream = New IO.FileStream(sfdSave.FileName, IO.FileMode.Create)
+            TES5Mod.WriteESPFile(CurrentNPC)
+            TES5Mod.TES5ModStream.Close()
+
+            ' The message mentions the mesh folder only when a mesh was actually written.
+            If NewNif IsNot Nothing Then
+                MessageBox.Show("Files Created." & vbCrLf & vbCrLf & _
+                                "Remember to include related mesh file in" & vbCrLf & _
+                                "'meshes' folder when applying the mod.")
+            Else
+                MessageBox.Show(".esp File Created.")
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Returns Nothing when no mesh needs writing. Otherwise it returns a head assembled from the
+    ''' NPC's original mesh, with changed parts taken from catalog meshes.
+    ''' </summary>
+    Public Function GetNewNPCNif(NewNPC As clsRecord) As clsNif
+        Dim NewNPCFormIDs As clsHeadPartFormIDs
+        Dim OldNPCFormIDs As clsHeadPartFormIDs
+        Dim OriginalNif As clsNif
+        Dim NewNif As clsNif
+        Dim TempNif As clsNif
+        Dim lpIndex As Integer
+        Dim lpCounter As Integer
+        Dim InitialHaircolor As clsColor3
+
+        NewNPCFormIDs = GetHeadPartFormIDs(NewNPC)
+        OldNPCFormIDs = GetHeadPartFormIDs(GetNPC(NewNPC.ID))
+
+        'If original and new FormIDs are the same then return nothing.
+        If NewNPCFormIDs = OldNPCFormIDs Then
+            Return Nothing
+        End If
+
+        'If the mesh FormIDs are the same and the haircolor is -1
+        'then return nothing. A recolored/regened head is unnecessary.
+        If NewNPCFormIDs.HasSameMeshFormIDs(OldNPCFormIDs) And NewNPCFormIDs.HairColorFormID = -1 Then
+            Return Nothing
+        End If
+
+        OriginalNif = GetNPCNif(NewNPC.ID)
+        NewNif = New clsNif
+
+        ' Only the header and footer are cloned; the parts below are assigned, not cloned.
+        NewNif.NiHeader = OriginalNif.NiHeader.Clone
+        NewNif.NiFooter = OriginalNif.NiFooter.Clone
+
+        'Add Actor-Root
+        NewNif.HeadStructure = New clsNPCHeadStructure
+        NewNif.HeadStructure.Root = OriginalNif.HeadStructure.Root
+        NewNif.HeadStructure.RootName = OriginalNif.HeadStructure.RootName
+        NewNif.HeadStructure.PartsRoot = OriginalNif.HeadStructure.PartsRoot
+        NewNif.HeadStructure.PartsRootName = OriginalNif.HeadStructure.PartsRootName
+
+        'Add Mouth
+        NewNif.HeadStructure.Mouth = OriginalNif.HeadStructure.Mouth
+        NewNif.HeadStructure.MouthName = OriginalNif.HeadStructure.MouthName
+        NewNif.HeadStructure.MouthStructure = OriginalNif.HeadStructure.MouthStructure
+        ' Bones and BonesName are parallel lists: entry i of BonesName names entry i of Bones, and
+        ' each name is added only once. Every merge must add to both lists or to neither. Mouth
+        ' and head merge only SkinBones; the other parts also merge BSkinBones.
+        If NewNif.HeadStructure.MouthStructure.SkinBones IsNot Nothing Then
+            For lpIndex = 0 To NewNif.HeadStructure.MouthStructure.SkinBones.Count - 1
+                If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.MouthStructure.SkinBonesName(lpIndex)) Then
+                    NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.MouthStructure.SkinBones(lpIndex))
+                    NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.MouthStructure.SkinBonesName(lpIndex))
+                End If
+            Next
+        End If
+
+        'Add Head
+        NewNif.HeadStructure.Head = OriginalNif.HeadStructure.Head
+        NewNif.HeadStructure.HeadName = OriginalNif.HeadStructure.HeadName
+        NewNif.HeadStructure.HeadStructure = OriginalNif.HeadStructure.HeadStructure
+        If NewNif.HeadStructure.HeadStructure.SkinBones IsNot Nothing Then
+            For lpIndex = 0 To NewNif.HeadStructure.HeadStructure.SkinBones.Count - 1
+                If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.HeadStructure.SkinBonesName(lpIndex)) Then
+                    NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.HeadStructure.SkinBones(lpIndex))
+                    NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.HeadStructure.SkinBonesName(lpIndex))
+                End If
+            Next
+        End If
+
+        'Hair Shader
+        InitialHaircolor = Nothing
+        ' A negative ID is treated like an unchanged colour, so the colour is read from the NPC's
+        ' original head. Otherwise it is read from the catalog mesh for the new race and hair
+        ' colour.
+        If NewNPCFormIDs.HairColorFormID = OldNPCFormIDs.HairColorFormID Or NewNPCFormIDs.HairColorFormID < 0 Then
+            TempNif = OriginalNif
+        Else
+            TempNif = GetNPCNif(FaceCatalog.GetHairColorMesh(NewNPCFormIDs.RaceFormID, NewNPCFormIDs.HairColorFormID))
+        End If
+        ' Both sides of each And are evaluated, so every *Structure and its Shader must exist even
+        ' when the matching node is Nothing. The colour comes from the first part that has one, in
+        ' the order hair, hairline, shaved hair, facial hair, facial hair bit, brows.
+        If Not TempNif.HeadStructure.Hair Is Nothing And Not TempNif.HeadStructure.HairStructure.Shader.T6Unknown Is Nothing Then
+            InitialHaircolor = TempNif.HeadStructure.HairStructure.Shader.T6Unknown
+        ElseIf Not TempNif.HeadStructure.HairLine Is Nothing And Not TempNif.HeadStructure.HairLineStructure.Shader.T6Unknown Is Nothing Then
+            InitialHaircolor = TempNif.HeadStructure.HairLineStructure.Shader.T6Unknown
+        ElseIf Not TempNif.HeadStructure.HairShaved Is Nothing And Not TempNif.HeadStructure.HairShavedStructure.Shader.T6Unknown Is Nothing Then
+            InitialHaircolor = TempNif.HeadStructure.HairShavedStructure.Shader.T6Unknown
+        ElseIf Not TempNif.HeadStructure.FacialHair Is Nothing And Not TempNif.HeadStructure.FacialHairStructure.Shader.T6Unknown Is Nothing Then
+            InitialHaircolor = TempNif.HeadStructure.FacialHairStructure.Shader.T6Unknown
+        ElseIf Not TempNif.HeadStructure.FacialHairBit Is Nothing And Not TempNif.HeadStructure.FacialHairBitStructure.Shader.T6Unknown Is Nothing Then
+            InitialHaircolor = TempNif.HeadStructure.FacialHairBitStructure.Shader.T6Unknown
+        ElseIf Not TempNif.HeadStructure.Brows Is Nothing And Not TempNif.HeadStructure.BrowsStructure.Shader.T6Unknown Is Nothing Then
+            InitialHaircolor = TempNif.HeadStructure.BrowsStructure.Shader.T6Unknown
+        Else
+            ' This is reached only when the first mesh has none of the six parts with a colour. If
+            ' this mesh has none either, InitialHaircolor stays Nothing, and Nothing is written
+            ' into every hair, brow and beard shader copied below.
+            TempNif = GetNPCNif(FaceCatalog.GetHairColorMesh(NewNPCFormIDs.RaceFormID, NewNPCFormIDs.HairColorFormID))
+            If Not TempNif.HeadStructure.Hair Is Nothing And Not TempNif.HeadStructure.HairStructure.Shader.T6Unknown Is Nothing Then
+                InitialHaircolor = TempNif.HeadStructure.HairStructure.Shader.T6Unknown
+            ElseIf Not TempNif.HeadStructure.HairLine Is Nothing And Not TempNif.HeadStructure.HairLineStructure.Shader.T6Unknown Is Nothing Then
+                InitialHaircolor = TempNif.HeadStructure.HairLineStructure.Shader.T6Unknown
+            ElseIf Not TempNif.HeadStructure.HairShaved Is Nothing And Not TempNif.HeadStructure.HairShavedStructure.Shader.T6Unknown Is Nothing Then
+                InitialHaircolor = TempNif.HeadStructure.HairShavedStructure.Shader.T6Unknown
+            ElseIf Not TempNif.HeadStructure.FacialHair Is Nothing And Not TempNif.HeadStructure.FacialHairStructure.Shader.T6Unknown Is Nothing Then
+                InitialHaircolor = TempNif.HeadStructure.FacialHairStructure.Shader.T6Unknown
+            ElseIf Not TempNif.HeadStructure.FacialHairBit Is Nothing And Not TempNif.HeadStructure.FacialHairBitStructure.Shader.T6Unknown Is Nothing Then
+                InitialHaircolor = TempNif.HeadStructure.FacialHairBitStructure.Shader.T6Unknown
+            ElseIf Not TempNif.HeadStructure.Brows Is Nothing And Not TempNif.HeadStructure.BrowsStructure.Shader.T6Unknown Is Nothing Then
+                InitialHaircolor = TempNif.HeadStructure.BrowsStructure.Shader.T6Unknown
+            End If
+        End If
+
+        'Complexion
+        If NewNPCFormIDs.ComplexionFormID > -1 AndAlso _
+           NewNPCFormIDs.ComplexionFormID <> OldNPCFormIDs.ComplexionFormID Then
+            TempNif = GetNPCNif(FaceCatalog.GetComplexionMesh(NewNPCFormIDs.RaceFormID, NewNPCFormIDs.Gender, NewNPCFormIDs.ComplexionFormID))
+            ' Only texture slot 3 of the head shader is replaced. The head geometry and its other
+            ' textures stay from the original mesh.
+            NewNif.HeadStructure.HeadStructure.ShaderTexture.Textures(3) = TempNif.HeadStructure.HeadStructure.ShaderTexture.Textures(3)
+        End If
+
+        'Hair
+        If NewNPCFormIDs.HairFormID > -1 Then
+            ' An unchanged part is copied from the NPC's own mesh. A changed one comes from the
+            ' catalog mesh for the new race, gender and part, looked up with its HDPTs name.
+            If NewNPCFormIDs.HairFormID = OldNPCFormIDs.HairFormID Then
+                TempNif = OriginalNif
+            Else
+                TempNif = GetNPCNif(FaceCatalog.GetPartMesh(NewNPCFormIDs.RaceFormID, NewNPCFormIDs.Gender, NewNPCFormIDs.HairFormID, GetValue(HDPTs, NewNPCFormIDs.HairFormID)))
+            End If
+
+            If TempNif.HeadStructure.HairShaved IsNot Nothing Then
+                NewNif.HeadStructure.HairShaved = TempNif.HeadStructure.HairShaved
+                NewNif.HeadStructure.HairShavedName = TempNif.HeadStructure.HairShavedName
+                NewNif.HeadStructure.HairShavedStructure = TempNif.HeadStructure.HairShavedStructure
+
+                'Add original hair color
+                NewNif.HeadStructure.HairShavedStructure.Shader.T6Unknown = InitialHaircolor
+
+                If NewNif.HeadStructure.HairShavedStructure.SkinBones IsNot Nothing Then
+                    For lpIndex = 0 To NewNif.HeadStructure.HairShavedStructure.SkinBones.Count - 1
+                        If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.HairShavedStructure.SkinBonesName(lpIndex)) Then
+                            NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.HairShavedStructure.SkinBones(lpIndex))
+                            NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.HairShavedStructure.SkinBonesName(lpIndex))
+                        End If
+                    Next
+                End If
+                If NewNif.HeadStructure.HairShavedStructure.BSkinBones IsNot Nothing Then
+                    For lpIndex = 0 To NewNif.HeadStructure.HairShavedStructure.BSkinBones.Count - 1
+                        If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.HairShavedStructure.BSkinBonesName(lpIndex)) Then
+                            NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.HairShavedStructure.BSkinBones(lpIndex))
+                            NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.HairShavedStructure.BSkinBonesName(lpIndex))
+                        End If
+                    Next
+                End If
+            End If
+
+            If TempNif.HeadStructure.Hair IsNot Nothing Then
+                NewNif.HeadStructure.Hair = TempNif.HeadStructure.Hair
+                NewNif.HeadStructure.HairName = TempNif.HeadStructure.HairName
+                NewNif.HeadStructure.HairStructure = TempNif.HeadStructure.HairStructure
+
+                'Add original hair color
+                NewNif.HeadStructure.HairStructure.Shader.T6Unknown = InitialHaircolor
+
+                If NewNif.HeadStructure.HairStructure.SkinBones IsNot Nothing Then
+                    For lpIndex = 0 To NewNif.HeadStructure.HairStructure.SkinBones.Count - 1
+                        If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.HairStructure.SkinBonesName(lpIndex)) Then
+                            NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.HairStructure.SkinBones(lpIndex))
+                            NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.HairStructure.SkinBonesName(lpIndex))
+                        End If
+                    Next
+                End If
+                If NewNif.HeadStructure.HairStructure.BSkinBones IsNot Nothing Then
+                    For lpIndex = 0 To NewNif.HeadStructure.HairStructure.BSkinBones.Count - 1
+                        If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.HairStructure.BSkinBonesName(lpIndex)) Then
+                            NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.HairStructure.BSkinBones(lpIndex))
+                            NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.HairStructure.BSkinBonesName(lpIndex))
+                        End If
+                    Next
+                End If
+            End If
+
+            If TempNif.HeadStructure.HairLine IsNot Nothing Then
+                NewNif.HeadStructure.HairLine = TempNif.HeadStructure.HairLine
+                NewNif.HeadStructure.HairLineName = TempNif.HeadStructure.HairLineName
+                NewNif.HeadStructure.HairLineStructure = TempNif.HeadStructure.HairLineStructure
+
+                'Add original hair color
+                NewNif.HeadStructure.HairLineStructure.Shader.T6Unknown = InitialHaircolor
+
+                If NewNif.HeadStructure.HairLineStructure.SkinBones IsNot Nothing Then
+                    For lpIndex = 0 To NewNif.HeadStructure.HairLineStructure.SkinBones.Count - 1
+                        If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.HairLineStructure.SkinBonesName(lpIndex)) Then
+                            NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.HairLineStructure.SkinBones(lpIndex))
+                            NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.HairLineStructure.SkinBonesName(lpIndex))
+                        End If
+                    Next
+                End If
+                If NewNif.HeadStructure.HairLineStructure.BSkinBones IsNot Nothing Then
+                    For lpIndex = 0 To NewNif.HeadStructure.HairLineStructure.BSkinBones.Count - 1
+                        If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.HairLineStructure.BSkinBonesName(lpIndex)) Then
+                            NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.HairLineStructure.BSkinBones(lpIndex))
+                            NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.HairLineStructure.BSkinBonesName(lpIndex))
+                        End If
+                    Next
+                End If
+
+            End If
+        End If
+
+        'Scars
+        If NewNPCFormIDs.MarksFormID > -1 Then
+            ' Marks take no hair colour, unlike hair, brows and beard. Marks1 and Marks2 are each
+            ' copied when present.
+            If NewNPCFormIDs.MarksFormID = OldNPCFormIDs.MarksFormID Then
+                TempNif = OriginalNif
+            Else
+                TempNif = GetNPCNif(FaceCatalog.GetPartMesh(NewNPCFormIDs.RaceFormID, NewNPCFormIDs.Gender, NewNPCFormIDs.MarksFormID, GetValue(HDPTs, NewNPCFormIDs.MarksFormID)))
+            End If
+
+            'Typicaly 1 or 2 mark parts per npc/race?
+            If TempNif.HeadStructure.Marks1 IsNot Nothing Then
+                NewNif.HeadStructure.Marks1 = TempNif.HeadStructure.Marks1
+                NewNif.HeadStructure.Marks1Name = TempNif.HeadStructure.Marks1Name
+                NewNif.HeadStructure.Marks1Structure = TempNif.HeadStructure.Marks1Structure
+
+                If NewNif.HeadStructure.Marks1Structure.SkinBones IsNot Nothing Then
+                    For lpIndex = 0 To NewNif.HeadStructure.Marks1Structure.SkinBones.Count - 1
+                        If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.Marks1Structure.SkinBonesName(lpIndex)) Then
+                            NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.Marks1Structure.SkinBones(lpIndex))
+                            NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.Marks1Structure.SkinBonesName(lpIndex))
+                        End If
+                    Next
+                End If
+                If NewNif.HeadStructure.Marks1Structure.BSkinBones IsNot Nothing Then
+                    For lpIndex = 0 To NewNif.HeadStructure.Marks1Structure.BSkinBones.Count - 1
+                        If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.Marks1Structure.BSkinBonesName(lpIndex)) Then
+                            NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.Marks1Structure.BSkinBones(lpIndex))
+                            NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.Marks1Structure.BSkinBonesName(lpIndex))
+                        End If
+                    Next
+                End If
+            End If
+
+            If TempNif.HeadStructure.Marks2 IsNot Nothing Then
+                NewNif.HeadStructure.Marks2 = TempNif.HeadStructure.Marks2
+                NewNif.HeadStructure.Marks2Name = TempNif.HeadStructure.Marks2Name
+                NewNif.HeadStructure.Marks2Structure = TempNif.HeadStructure.Marks2Structure
+
+                If NewNif.HeadStructure.Marks2Structure.SkinBones IsNot Nothing Then
+                    For lpIndex = 0 To NewNif.HeadStructure.Marks2Structure.SkinBones.Count - 1
+                        If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.Marks2Structure.SkinBonesName(lpIndex)) Then
+                            NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.Marks2Structure.SkinBones(lpIndex))
+                            NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.Marks2Structure.SkinBonesName(lpIndex))
+                        End If
+                    Next
+                End If
+                If NewNif.HeadStructure.Marks2Structure.BSkinBones IsNot Nothing Then
+                    For lpIndex = 0 To NewNif.HeadStructure.Marks2Structure.BSkinBones.Count - 1
+                        If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.Marks2Structure.BSkinBonesName(lpIndex)) Then
+                            NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.Marks2Structure.BSkinBones(lpIndex))
+                            NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.Marks2Structure.BSkinBonesName(lpIndex))
+                        End If
+                    Next
+                End If
+            End If
+        End If
+
+        'Brow
+        If NewNPCFormIDs.BrowsFormID > -1 Then
+            If NewNPCFormIDs.BrowsFormID = OldNPCFormIDs.BrowsFormID Then
+                TempNif = OriginalNif
+            Else
+                TempNif = GetNPCNif(FaceCatalog.GetPartMesh(NewNPCFormIDs.RaceFormID, NewNPCFormIDs.Gender, NewNPCFormIDs.BrowsFormID, GetValue(HDPTs, NewNPCFormIDs.BrowsFormID)))
+            End If
+
+            If TempNif.HeadStructure.Brows IsNot Nothing Then
+                NewNif.HeadStructure.Brows = TempNif.HeadStructure.Brows
+                NewNif.HeadStructure.BrowsName = TempNif.HeadStructure.BrowsName
+                NewNif.HeadStructure.BrowsStructure = TempNif.HeadStructure.BrowsStructure
+
+                'Add original hair color
+                NewNif.HeadStructure.BrowsStructure.Shader.T6Unknown = InitialHaircolor
+
+                If NewNif.HeadStructure.BrowsStructure.SkinBones IsNot Nothing Then
+                    For lpIndex = 0 To NewNif.HeadStructure.BrowsStructure.SkinBones.Count - 1
+                        If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.BrowsStructure.SkinBonesName(lpIndex)) Then
+                            NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.BrowsStructure.SkinBones(lpIndex))
+                            NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.BrowsStructure.SkinBonesName(lpIndex))
+                        End If
+                    Next
+                End If
+                If NewNif.HeadStructure.BrowsStructure.BSkinBones IsNot Nothing Then
+                    For lpIndex = 0 To NewNif.HeadStructure.BrowsStructure.BSkinBones.Count - 1
+                        If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.BrowsStructure.BSkinBonesName(lpIndex)) Then
+                            NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.BrowsStructure.BSkinBones(lpIndex))
+                            NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.BrowsStructure.BSkinBonesName(lpIndex))
+                        End If
+                    Next
+                End If
+            End If
+        End If
+
+        'Eyes
+        If NewNPCFormIDs.EyesFormID > -1 Then
+            If NewNPCFormIDs.EyesFormID = OldNPCFormIDs.EyesFormID Then
+                TempNif = OriginalNif
+            Else
+                TempNif = GetNPCNif(FaceCatalog.GetPartMesh(NewNPCFormIDs.RaceFormID, NewNPCFormIDs.Gender, NewNPCFormIDs.EyesFormID, GetValue(HDPTs, NewNPCFormIDs.EyesFormID)))
+            End If
+
+            ' If the chosen eyes mesh has no eye node, the new head gets no eyes at all.
+            If TempNif.HeadStructure.Eyes IsNot Nothing Then
+                'eyes structure and shape
+                NewNif.HeadStructure.Eyes = OriginalNif.HeadStructure.Eyes
+                NewNif.HeadStructure.EyesName = TempNif.HeadStructure.EyesName
+                NewNif.HeadStructure.EyesStructure = OriginalNif.HeadStructure.EyesStructure
+
+                NewNif.HeadStructure.EyesStructure.Shader = TempNif.HeadStructure.EyesStructure.Shader
+                NewNif.HeadStructure.EyesStructure.ShaderTexture = TempNif.HeadStructure.EyesStructure.ShaderTexture
+                NewNif.HeadStructure.EyesStructure.Alpha = TempNif.HeadStructure.EyesStructure.Alpha
+
+                If NewNif.HeadStructure.EyesStructure.SkinBones IsNot Nothing Then
+                    For lpIndex = 0 To NewNif.HeadStructure.EyesStructure.SkinBones.Count - 1
+                        If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.EyesStructure.SkinBonesName(lpIndex)) Then
+                            NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.EyesStructure.SkinBones(lpIndex))
+                            NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.EyesStructure.SkinBonesName(lpIndex))
+                        End If
+                    Next
+                End If
+                If NewNif.HeadStructure.EyesStructure.BSkinBones IsNot Nothing Then
+                    For lpIndex = 0 To NewNif.HeadStructure.EyesStructure.BSkinBones.Count - 1
+                        If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.EyesStructure.BSkinBonesName(lpIndex)) Then
+                            NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.EyesStructure.BSkinBones(lpIndex))
+                            NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.EyesStructure.BSkinBonesName(lpIndex))
+                        End If
+                    Next
+                End If
+            End If
+        End If
+
+        'Beard
+        If NewNPCFormIDs.FacialHairFormID > -1 Then
+            If NewNPCFormIDs.FacialHairFormID = OldNPCFormIDs.FacialHairFormID Then
+                TempNif = OriginalNif
+            Else
+                TempNif = GetNPCNif(FaceCatalog.GetPartMesh(NewNPCFormIDs.RaceFormID, NewNPCFormIDs.Gender, NewNPCFormIDs.FacialHairFormID, GetValue(HDPTs, NewNPCFormIDs.FacialHairFormID)))
+            End If
+
+            If TempNif.HeadStructure.FacialHair IsNot Nothing Then
+                NewNif.HeadStructure.FacialHair = TempNif.HeadStructure.FacialHair
+                NewNif.HeadStructure.FacialHairName = TempNif.HeadStructure.FacialHairName
+                NewNif.HeadStructure.FacialHairStructure = TempNif.HeadStructure.FacialHairStructure
+
+                'Add original hair color
+                NewNif.HeadStructure.FacialHairStructure.Shader.T6Unknown = InitialHaircolor
+
+                If NewNif.HeadStructure.FacialHairStructure.SkinBones IsNot Nothing Then
+                    For lpIndex = 0 To NewNif.HeadStructure.FacialHairStructure.SkinBones.Count - 1
+                        If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.FacialHairStructure.SkinBonesName(lpIndex)) Then
+                            NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.FacialHairStructure.SkinBones(lpIndex))
+                            NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.FacialHairStructure.SkinBonesName(lpIndex))
+                        End If
+                    Next
+                End If
+                If NewNif.HeadStructure.FacialHairStructure.BSkinBones IsNot Nothing Then
+                    For lpIndex = 0 To NewNif.HeadStructure.FacialHairStructure.BSkinBones.Count - 1
+                        If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.FacialHairStructure.BSkinBonesName(lpIndex)) Then
+                            NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.FacialHairStructure.BSkinBones(lpIndex))
+                            NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.FacialHairStructure.BSkinBonesName(lpIndex))
+                        End If
+                    Next
+                End If
+
+            End If
+
+            ' FacialHairBit comes from the same beard mesh as FacialHair and gets the same hair
+            ' colour.
+            If TempNif.HeadStructure.FacialHairBit IsNot Nothing Then
+                NewNif.HeadStructure.FacialHairBit = TempNif.HeadStructure.FacialHairBit
+                NewNif.HeadStructure.FacialHairBitName = TempNif.HeadStructure.FacialHairBitName
+                NewNif.HeadStructure.FacialHairBitStructure = TempNif.HeadStructure.FacialHairBitStructure
+
+                'Add original hair color
+                NewNif.HeadStructure.FacialHairBitStructure.Shader.T6Unknown = InitialHaircolor
+
+                If NewNif.HeadStructure.FacialHairBitStructure.SkinBones IsNot Nothing Then
+                    For lpIndex = 0 To NewNif.HeadStructure.FacialHairBitStructure.SkinBones.Count - 1
+                        If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.FacialHairBitStructure.SkinBonesName(lpIndex)) Then
+                            NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.FacialHairBitStructure.SkinBones(lpIndex))
+                            NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.FacialHairBitStructure.SkinBonesName(lpIndex))
+                        End If
+                    Next
+                End If
+                If NewNif.HeadStructure.FacialHairBitStructure.BSkinBones IsNot Nothing Then
+                    For lpIndex = 0 To NewNif.HeadStructure.FacialHairBitStructure.BSkinBones.Count - 1
+                        If Not NewNif.HeadStructure.BonesName.Contains(NewNif.HeadStructure.FacialHairBitStructure.BSkinBonesName(lpIndex)) Then
+                            NewNif.HeadStructure.Bones.Add(NewNif.HeadStructure.FacialHairBitStructure.BSkinBones(lpIndex))
+                            NewNif.HeadStructure.BonesName.Add(NewNif.HeadStructure.FacialHairBitStructure.BSkinBonesName(lpIndex))
+                        End If
+                    Next
+                End If
+
+            End If
+        End If
+
+        NewNif.ConstructNifFromStructure()
+
+        Return NewNif
+    End Function
+
+    ''' <summary>
+    ''' This overload loads a catalog mesh by file name. The ID overload below loads the NPC's
+    ''' original head.
+    ''' </summary>
+    Public Function GetNPCNif(Filename As String) As clsNif
+        Dim niffile As clsNifFile
+
+        niffile = New clsNifFile
+        GetNPCNif = niffile.GetNif(GetRawNPCNif(Filename))
+    End Function
+
+    Public Function GetNPCNif(ID As UInt32) As clsNif
+        Dim niffile As clsNifFile
+
+        niffile = New clsNifFile
+        GetNPCNif = niffile.GetNif(GetRawNPCNif(ID))
+    End Function
+
+    ''' <summary>
+    ''' Scans all fields once. A kind with no field keeps the default of clsHeadPartFormIDs, which
+    ''' the callers compare with -1.
+    ''' </summary>
+    Public Function GetHeadPartFormIDs(SourceNPC As clsRecord) As clsHeadPartFormIDs
+        Dim lpIndex1 As Integer
+        Dim Temp As String
+
+
+        GetHeadPartFormIDs = New clsHeadPartFormIDs
+        With GetHeadPartFormIDs
+            For lpIndex1 = 0 To SourceNPC.Fields.Count - 1
+                Select Case SourceNPC.Fields(lpIndex1).FieldType
+                    Case "ACBS"
+                        ' Gender is bit 0 of the first four bytes of ACBS, so Data must hold at
+                        ' least 4 bytes. For example, flags &H00000001 give True and &H00000040
+                        ' give False.
+                        .Gender = (BitConverter.ToInt32(CType(SourceNPC.Fields(lpIndex1).Data, Byte()), 0) And &H1) <> 0
+                    Case "RNAM"
+                        ' IDs are held as Integer, and CInt raises OverflowException for a value
+                        ' above &H7FFFFFFF.
+                        .RaceFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
+                    Case "PNAM"
+                        Temp = GetValue(HDPTs, CUInt(SourceNPC.Fields(lpIndex1).Data))
+                        ' Order matters here. "HairLine" is excluded first so hairline parts are
+                        ' not taken as hair, and a name matching several words goes to the first
+                        ' match. Matching is case-sensitive, a name matching none is ignored, and
+                        ' a later PNAM of the same kind overwrites an earlier one.
+                        If Not Temp.Contains("HairLine") And Temp.Contains("Hair") Then
+                            .HairFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
+                        ElseIf Temp.Contains("Marks") Then
+                            .MarksFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
+                        ElseIf Temp.Contains("Brows") Then
+                            .BrowsFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
+                        ElseIf Temp.Contains("Eyes") Then
+                            .EyesFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
+                        ElseIf Temp.Contains("Beard") Or Temp.Contains("Mustache") Then
+                            .FacialHairFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
+                        End If
+                    Case "HCLF"
+                        .HairColorFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
+                    Case "FTST"
+                        .ComplexionFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
+                End Select
+            Next
+        End With
+    End Function
+
+    Private Sub ComboBoxFix(sender As Object, e As EventArgs) Handles cboNPCs.TextChanged, cboFactionList.TextChanged, _
+        cboInfoSleepingOutfit.TextChanged, cboInfoDefaultOutfit.TextChanged, cboInfoCrimeFaction.TextChanged, cboInfoCombatStyle.TextChanged, _
+        cboInfoVoice.TextChanged, cboInfoClass.TextChanged, cboInfoRace.TextChanged, cboInfoAssistance.TextChanged, cboInfoMood.TextChanged, _
+        cboInfoAggression.TextChanged, cboInfoMorality.TextChanged, cboInfoConfidence.TextChanged, cboInventoryList.TextChanged, cboSpellList.TextChanged, _
+        cboAIPackList.TextChanged, _
+        cboAHair.TextChanged, cboAHairColor.TextChanged, cboAComplexion.TextChanged, cboAMarks.TextChanged, cboABrows.TextChanged, cboAEyes.TextChanged, cboAFacialHair.TextChanged
+        ' sender is Object, so this call is late-bound. It compiles only because Option Strict is
+        ' not on, and every handled control must have DroppedDown.
+        sender.DroppedDown = False
+    End Sub
+
+End Class
