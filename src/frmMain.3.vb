@@ -46,7 +46,7 @@ Partial Public Class frmMain
                 For i As Integer = 0 To StringDir.Length - 1
                     ' The name is lowercased so the match ignores case; for example,
                     ' "Skyrim_English.STRINGS" matches.
-                    tmpString = StringDir(i).Substring(StringDir(i).LastIndexOf("\") + 1).ToLower
+                    tmpString = StringDir(i).Substring(StringDir(i).LastIndexOf(IO.Path.DirectorySeparatorChar) + 1).ToLower
                     ' The first file whose name matches is used, and the scan stops there.
                     If tmpString.StartsWith("skyrim_") And tmpString.EndsWith(".strings") Then
                         SkyrimStringsPath = StringDir(i)

@@ -37,7 +37,7 @@ Partial Public Class frmMain
                 niffile = New clsNifFile
                 ' The mesh folder is placed beside the chosen .esp. For example, C:\Mods\Foo.esp
                 ' gives C:\Mods\meshes\actors\character\facegendata\facegeom\skyrim.esm\.
-                savefile = sfdSave.FileName.Remove(sfdSave.FileName.LastIndexOf("\")) & "\meshes\actors\character\facegendata\facegeom\skyrim.esm\"
+                savefile = sfdSave.FileName.Remove(sfdSave.FileName.LastIndexOf(IO.Path.DirectorySeparatorChar)) & "\meshes\actors\character\facegendata\facegeom\skyrim.esm\"
                 ' CreateDirectory also creates missing parent folders and does nothing if the
                 ' folder already exists.
                 IO.Directory.CreateDirectory(savefile)
@@ -61,6 +61,183 @@ Partial Public Class frmMain
                 MessageBox.Show(".esp File Created.")
             End If
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Returns a clone of the NPC that the window shows, holding every value the tabs hold, ready
+    ''' for WriteESPFile and GetNewNPCNif. The record in NPCs stays as it was.
+    ''' </summary>
+    Public Function CloneCurrentNPC() As clsRecord
+        Dim NewNPC As clsRecord
+        Dim NPCEditorID As String
+        Dim ItemText As String
+        Dim Data() As Byte
+        Dim NewFields As List(Of clsField)
+        Dim lpIndex As Integer
+
+        ' The editor ID is found as cboNPCs_SelectedIndexChanged finds it, between the brackets.
+        NPCEditorID = cboNPCs.SelectedItem
+        NPCEditorID = NPCEditorID.Substring(NPCEditorID.IndexOf("[") + 1)
+        NPCEditorID = NPCEditorID.Remove(NPCEditorID.Length - 1, 1)
+        NewNPC = GetNPC(NPCEditorID).Clone
+
+        ' Byte() payloads are copies in the clone and are changed in place. Any other payload is
+        ' shared with the record in NPCs, so it is replaced and never changed.
+        For lpIndex = 0 To NewNPC.Fields.Count - 1
+            With NewNPC.Fields(lpIndex)
+                Select Case .FieldType
+                    Case "FULL"
+                        ' The plugin is written without the localized flag, so names are text.
+                        .Data = GetString(CUInt(.Data))
+                    Case "SHRT"
+                        .Data = GetString(BitConverter.ToUInt32(.Data, 0))
+                    Case "DNAM"
+                        Data = .Data
+                        Data(0) = nudOneHanded.Value
+                        Data(1) = nudTwoHanded.Value
+                        Data(2) = nudArchery.Value
+                        Data(3) = nudBlock.Value
+                        Data(4) = nudSmithing.Value
+                        Data(5) = nudHeavyArmor.Value
+                        Data(6) = nudLightArmor.Value
+                        Data(7) = nudPickpocket.Value
+                        Data(8) = nudLockpicking.Value
+                        Data(9) = nudSneak.Value
+                        Data(10) = nudAlchemy.Value
+                        Data(11) = nudSpeechcraft.Value
+                        Data(12) = nudAlteration.Value
+                        Data(13) = nudConjuration.Value
+                        Data(14) = nudDestruction.Value
+                        Data(15) = nudIllusion.Value
+                        Data(16) = nudRestoration.Value
+                        Data(17) = nudEnchanting.Value
+                    Case "AIDT"
+                        Data = .Data
+                        Data(0) = cboInfoAggression.SelectedIndex
+                        Data(1) = cboInfoConfidence.SelectedIndex
+                        Data(2) = nudInfoEnergy.Value
+                        Data(3) = cboInfoMorality.SelectedIndex
+                        Data(4) = cboInfoMood.SelectedIndex
+                        Data(5) = cboInfoAssistance.SelectedIndex
+                    Case "ACBS"
+                        ' Essential is bit &H2 and auto level bit &H10 of byte 0; stance is bit &H8
+                        ' and loot corpse bit &H10 of byte 2. Every other bit is kept.
+                        Data = .Data
+                        Data(0) = (Data(0) And Not &H12) Or cboInfoEssential.SelectedIndex * &H2 Or cboInfoAutoLevel.SelectedIndex * &H10
+                        Data(2) = (Data(2) And Not &H18) Or cboInfoStance.SelectedIndex * &H8 Or cboInfoLootCorpse.SelectedIndex * &H10
+                End Select
+            End With
+        Next
+
+        SetComboField(NewNPC, "RNAM", cboInfoRace, RACEs)
+        SetComboField(NewNPC, "CNAM", cboInfoClass, CLASls)
+        SetComboField(NewNPC, "VTCK", cboInfoVoice, VTYPs)
+        SetComboField(NewNPC, "ZNAM", cboInfoCombatStyle, CSTYs)
+        SetComboField(NewNPC, "DOFT", cboInfoDefaultOutfit, OTFTs)
+        SetComboField(NewNPC, "SOFT", cboInfoSleepingOutfit, OTFTs)
+        SetComboField(NewNPC, "FTST", cboAComplexion, TXSTs)
+        SetComboField(NewNPC, "HCLF", cboAHairColor, CLFMs)
+
+        ' The crime faction combo holds "Name [XXXXXXXX]", the ID in hex between the brackets.
+        NewFields = New List(Of clsField)
+        ItemText = cboInfoCrimeFaction.SelectedItem
+        If cboInfoCrimeFaction.SelectedIndex > -1 AndAlso ItemText <> "--NONE--" Then
+            NewFields.Add(New clsField With {.FieldType = "CRIF", .Data = Convert.ToUInt32(ItemText.Substring(ItemText.LastIndexOf("[") + 1, 8), 16)})
+        End If
+        ReplaceNPCFields(NewNPC, NewFields, Function(Field) Field.FieldType = "CRIF")
+
+        ' One SNAM per faction row, with the ID from the label's brackets and the rank from its box.
+        NewFields = New List(Of clsField)
+        For lpIndex = 0 To flpFactions.Controls.Count - 1
+            ItemText = flpFactions.Controls(lpIndex).Controls(0).Text
+            NewFields.Add(New clsField With {.FieldType = "SNAM", .Data = New clsSNAM With {
+                .ID = Convert.ToUInt32(ItemText.Substring(ItemText.LastIndexOf("[") + 1, 8), 16),
+                .Rank = CType(flpFactions.Controls(lpIndex).Controls(1), NumericUpDown).Value,
+                .Flags = New Byte(2) {}}})
+        Next
+        ReplaceNPCFields(NewNPC, NewFields, Function(Field) Field.FieldType = "SNAM")
+
+        ' SPCT counts the SPLO fields that follow it, and COCT the CNTO fields.
+        NewFields = New List(Of clsField)
+        For lpIndex = 0 To flpSpells.Controls.Count - 1
+            NewFields.Add(New clsField With {.FieldType = "SPLO", .Data = GetIndex(SPELs, flpSpells.Controls(lpIndex).Controls(0).Text)})
+        Next
+        If NewFields.Count > 0 Then NewFields.Insert(0, New clsField With {.FieldType = "SPCT", .Data = CUInt(NewFields.Count)})
+        ReplaceNPCFields(NewNPC, NewFields, Function(Field) Field.FieldType = "SPCT" Or Field.FieldType = "SPLO")
+
+        NewFields = New List(Of clsField)
+        For lpIndex = 0 To flpInventory.Controls.Count - 1
+            NewFields.Add(New clsField With {.FieldType = "CNTO", .Data = New clsCNTO With {
+                .ID = GetIndex(ITEMs, flpInventory.Controls(lpIndex).Controls(0).Text),
+                .Count = CType(flpInventory.Controls(lpIndex).Controls(1), NumericUpDown).Value}})
+        Next
+        If NewFields.Count > 0 Then NewFields.Insert(0, New clsField With {.FieldType = "COCT", .Data = CUInt(NewFields.Count)})
+        ReplaceNPCFields(NewNPC, NewFields, Function(Field) Field.FieldType = "COCT" Or Field.FieldType = "CNTO")
+
+        NewFields = New List(Of clsField)
+        For lpIndex = 0 To flpAIPacks.Controls.Count - 1
+            NewFields.Add(New clsField With {.FieldType = "PKID", .Data = GetIndex(PACKs, flpAIPacks.Controls(lpIndex).Controls(0).Text)})
+        Next
+        ReplaceNPCFields(NewNPC, NewFields, Function(Field) Field.FieldType = "PKID")
+
+        ' Head parts of the kinds the appearance tab shows come from its combos, sorted by the same
+        ' words as in GetHeadPartFormIDs; head parts of other kinds stay.
+        NewFields = New List(Of clsField)
+        For Each PartCombo As ComboBox In {cboAHair, cboAMarks, cboABrows, cboAEyes, cboAFacialHair}
+            If PartCombo.SelectedIndex > -1 AndAlso PartCombo.SelectedItem <> "--NONE--" Then
+                NewFields.Add(New clsField With {.FieldType = "PNAM", .Data = GetIndex(HDPTs, PartCombo.SelectedItem)})
+            End If
+        Next
+        ReplaceNPCFields(NewNPC, NewFields, Function(Field)
+                                                If Field.FieldType <> "PNAM" Then Return False
+                                                Dim Part As String = GetValue(HDPTs, CUInt(Field.Data))
+                                                Return (Not Part.Contains("HairLine") And Part.Contains("Hair")) Or Part.Contains("Marks") Or Part.Contains("Brows") _
+                                                    Or Part.Contains("Eyes") Or Part.Contains("Beard") Or Part.Contains("Mustache")
+                                            End Function)
+
+        ' NAMA holds the four appearance numbers as 4-byte integers.
+        Data = BitConverter.GetBytes(CInt(nudAEyesType.Value)).Concat(BitConverter.GetBytes(CInt(nudAUnknownType.Value))) _
+            .Concat(BitConverter.GetBytes(CInt(nudANoseType.Value))).Concat(BitConverter.GetBytes(CInt(nudALipsType.Value))).ToArray
+        ReplaceNPCFields(NewNPC, New List(Of clsField) From {New clsField With {.FieldType = "NAMA", .Data = Data}}, Function(Field) Field.FieldType = "NAMA")
+
+        ' WriteNPCRecord writes Size and RecordSize as they stand: each Size is its payload's byte
+        ' count, and RecordSize leaves out the 24-byte record header.
+        For lpIndex = 0 To NewNPC.Fields.Count - 1
+            NewNPC.Fields(lpIndex).Size = NewNPC.Fields(lpIndex).GetSize - 6
+        Next
+        NewNPC.RecordSize = NewNPC.GetSize - 24
+
+        Return NewNPC
+    End Function
+
+    ''' <summary>
+    ''' Gives NPC the ID of the combo's item in Records as its FieldType field; "--NONE--" means
+    ''' no such field.
+    ''' </summary>
+    Private Sub SetComboField(ByVal NPC As clsRecord, ByVal FieldType As String, ByVal Source As ComboBox, ByVal Records As List(Of clsListItem))
+        Dim NewFields As New List(Of clsField)
+
+        If Source.SelectedIndex > -1 AndAlso Source.SelectedItem <> "--NONE--" Then
+            NewFields.Add(New clsField With {.FieldType = FieldType, .Data = GetIndex(Records, Source.SelectedItem)})
+        End If
+        ReplaceNPCFields(NPC, NewFields, Function(Field) Field.FieldType = FieldType)
+    End Sub
+
+    ''' <summary>
+    ''' Removes the fields that Matches picks and puts NewFields where the first of them stood, or at
+    ''' the end of the record when it had none.
+    ''' </summary>
+    Private Sub ReplaceNPCFields(ByVal NPC As clsRecord, ByVal NewFields As List(Of clsField), ByVal Matches As Func(Of clsField, Boolean))
+        Dim InsertIndex As Integer = NPC.Fields.Count
+        Dim lpIndex As Integer
+
+        For lpIndex = NPC.Fields.Count - 1 To 0 Step -1
+            If Matches(NPC.Fields(lpIndex)) Then
+                NPC.Fields.RemoveAt(lpIndex)
+                InsertIndex = lpIndex
+            End If
+        Next
+        NPC.Fields.InsertRange(InsertIndex, NewFields)
     End Sub
 
     ''' <summary>
@@ -144,37 +321,36 @@ Partial Public Class frmMain
         Else
             TempNif = GetNPCNif(FaceCatalog.GetHairColorMesh(NewNPCFormIDs.RaceFormID, NewNPCFormIDs.HairColorFormID))
         End If
-        ' Both sides of each And are evaluated, so every *Structure and its Shader must exist even
-        ' when the matching node is Nothing. The colour comes from the first part that has one, in
-        ' the order hair, hairline, shaved hair, facial hair, facial hair bit, brows.
-        If Not TempNif.HeadStructure.Hair Is Nothing And Not TempNif.HeadStructure.HairStructure.Shader.T6Unknown Is Nothing Then
+        ' The colour comes from the first part that has one, in the order hair, hairline, shaved
+        ' hair, facial hair, facial hair bit, brows.
+        If Not TempNif.HeadStructure.Hair Is Nothing AndAlso Not TempNif.HeadStructure.HairStructure.Shader.T6Unknown Is Nothing Then
             InitialHaircolor = TempNif.HeadStructure.HairStructure.Shader.T6Unknown
-        ElseIf Not TempNif.HeadStructure.HairLine Is Nothing And Not TempNif.HeadStructure.HairLineStructure.Shader.T6Unknown Is Nothing Then
+        ElseIf Not TempNif.HeadStructure.HairLine Is Nothing AndAlso Not TempNif.HeadStructure.HairLineStructure.Shader.T6Unknown Is Nothing Then
             InitialHaircolor = TempNif.HeadStructure.HairLineStructure.Shader.T6Unknown
-        ElseIf Not TempNif.HeadStructure.HairShaved Is Nothing And Not TempNif.HeadStructure.HairShavedStructure.Shader.T6Unknown Is Nothing Then
+        ElseIf Not TempNif.HeadStructure.HairShaved Is Nothing AndAlso Not TempNif.HeadStructure.HairShavedStructure.Shader.T6Unknown Is Nothing Then
             InitialHaircolor = TempNif.HeadStructure.HairShavedStructure.Shader.T6Unknown
-        ElseIf Not TempNif.HeadStructure.FacialHair Is Nothing And Not TempNif.HeadStructure.FacialHairStructure.Shader.T6Unknown Is Nothing Then
+        ElseIf Not TempNif.HeadStructure.FacialHair Is Nothing AndAlso Not TempNif.HeadStructure.FacialHairStructure.Shader.T6Unknown Is Nothing Then
             InitialHaircolor = TempNif.HeadStructure.FacialHairStructure.Shader.T6Unknown
-        ElseIf Not TempNif.HeadStructure.FacialHairBit Is Nothing And Not TempNif.HeadStructure.FacialHairBitStructure.Shader.T6Unknown Is Nothing Then
+        ElseIf Not TempNif.HeadStructure.FacialHairBit Is Nothing AndAlso Not TempNif.HeadStructure.FacialHairBitStructure.Shader.T6Unknown Is Nothing Then
             InitialHaircolor = TempNif.HeadStructure.FacialHairBitStructure.Shader.T6Unknown
-        ElseIf Not TempNif.HeadStructure.Brows Is Nothing And Not TempNif.HeadStructure.BrowsStructure.Shader.T6Unknown Is Nothing Then
+        ElseIf Not TempNif.HeadStructure.Brows Is Nothing AndAlso Not TempNif.HeadStructure.BrowsStructure.Shader.T6Unknown Is Nothing Then
             InitialHaircolor = TempNif.HeadStructure.BrowsStructure.Shader.T6Unknown
         Else
             ' This is reached only when the first mesh has none of the six parts with a colour. If
             ' this mesh has none either, InitialHaircolor stays Nothing, and Nothing is written
             ' into every hair, brow and beard shader copied below.
             TempNif = GetNPCNif(FaceCatalog.GetHairColorMesh(NewNPCFormIDs.RaceFormID, NewNPCFormIDs.HairColorFormID))
-            If Not TempNif.HeadStructure.Hair Is Nothing And Not TempNif.HeadStructure.HairStructure.Shader.T6Unknown Is Nothing Then
+            If Not TempNif.HeadStructure.Hair Is Nothing AndAlso Not TempNif.HeadStructure.HairStructure.Shader.T6Unknown Is Nothing Then
                 InitialHaircolor = TempNif.HeadStructure.HairStructure.Shader.T6Unknown
-            ElseIf Not TempNif.HeadStructure.HairLine Is Nothing And Not TempNif.HeadStructure.HairLineStructure.Shader.T6Unknown Is Nothing Then
+            ElseIf Not TempNif.HeadStructure.HairLine Is Nothing AndAlso Not TempNif.HeadStructure.HairLineStructure.Shader.T6Unknown Is Nothing Then
                 InitialHaircolor = TempNif.HeadStructure.HairLineStructure.Shader.T6Unknown
-            ElseIf Not TempNif.HeadStructure.HairShaved Is Nothing And Not TempNif.HeadStructure.HairShavedStructure.Shader.T6Unknown Is Nothing Then
+            ElseIf Not TempNif.HeadStructure.HairShaved Is Nothing AndAlso Not TempNif.HeadStructure.HairShavedStructure.Shader.T6Unknown Is Nothing Then
                 InitialHaircolor = TempNif.HeadStructure.HairShavedStructure.Shader.T6Unknown
-            ElseIf Not TempNif.HeadStructure.FacialHair Is Nothing And Not TempNif.HeadStructure.FacialHairStructure.Shader.T6Unknown Is Nothing Then
+            ElseIf Not TempNif.HeadStructure.FacialHair Is Nothing AndAlso Not TempNif.HeadStructure.FacialHairStructure.Shader.T6Unknown Is Nothing Then
                 InitialHaircolor = TempNif.HeadStructure.FacialHairStructure.Shader.T6Unknown
-            ElseIf Not TempNif.HeadStructure.FacialHairBit Is Nothing And Not TempNif.HeadStructure.FacialHairBitStructure.Shader.T6Unknown Is Nothing Then
+            ElseIf Not TempNif.HeadStructure.FacialHairBit Is Nothing AndAlso Not TempNif.HeadStructure.FacialHairBitStructure.Shader.T6Unknown Is Nothing Then
                 InitialHaircolor = TempNif.HeadStructure.FacialHairBitStructure.Shader.T6Unknown
-            ElseIf Not TempNif.HeadStructure.Brows Is Nothing And Not TempNif.HeadStructure.BrowsStructure.Shader.T6Unknown Is Nothing Then
+            ElseIf Not TempNif.HeadStructure.Brows Is Nothing AndAlso Not TempNif.HeadStructure.BrowsStructure.Shader.T6Unknown Is Nothing Then
                 InitialHaircolor = TempNif.HeadStructure.BrowsStructure.Shader.T6Unknown
             End If
         End If

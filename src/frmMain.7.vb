@@ -13,12 +13,12 @@ Partial Public Class frmMain
                         ' file name, and the second drops "Data" but keeps the trailing backslash.
                         ' For example, C:\Games\Skyrim\Data\Skyrim.esm becomes
                         ' C:\Games\Skyrim\Data and then C:\Games\Skyrim\.
-                        SkyrimInstalledPath = ofdLoad.FileName.Remove(ofdLoad.FileName.LastIndexOf("\"))
-                        SkyrimInstalledPath = SkyrimInstalledPath.Remove(SkyrimInstalledPath.LastIndexOf("\") + 1)
+                        SkyrimInstalledPath = ofdLoad.FileName.Remove(ofdLoad.FileName.LastIndexOf(IO.Path.DirectorySeparatorChar))
+                        SkyrimInstalledPath = SkyrimInstalledPath.Remove(SkyrimInstalledPath.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
                         If IO.Directory.Exists(SkyrimInstalledPath & "Data\Strings\") Then
                             Dim FileSearch As String() = IO.Directory.GetFiles(SkyrimInstalledPath & "Data\Strings\")
                             For FileIndex As Integer = 0 To FileSearch.Length - 1
-                                Dim FileName As String = FileSearch(FileIndex).Substring(FileSearch(FileIndex).LastIndexOf("\") + 1).ToLower()
+                                Dim FileName As String = FileSearch(FileIndex).Substring(FileSearch(FileIndex).LastIndexOf(IO.Path.DirectorySeparatorChar) + 1).ToLower()
                                 ' The comparison is case-insensitive because FileName was
                                 ' lowercased. GetFiles does not guarantee an order, so when
                                 ' several files match, which one is taken is not fixed.

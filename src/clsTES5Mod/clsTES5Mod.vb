@@ -567,4 +567,13 @@ Public Class clsRaceCatalog
         End If
     End Sub
 End Class
+
+''' <summary>
+''' Orders list items by Value, the editor ID the combos show, for List.Sort.
+''' </summary>
+Public Module modListItemSort
+    Public Function SortListItemName(ByVal x As clsListItem, ByVal y As clsListItem) As Integer
+        Return String.Compare(x.Value, y.Value)
+    End Function
+End Module
 End Namespace
