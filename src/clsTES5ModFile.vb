@@ -2,6 +2,10 @@ Imports Skyrim_NPC_Editor.clsTES5Mod
 
 Public Class clsTES5ModFile
     Public TES5ModStream As IO.FileStream
+    ''' <summary>
+    ''' Set by GetTES4Record from the header's flag &amp;H80: a localized file holds string IDs in FULL.
+    ''' </summary>
+    Public Localized As Boolean
 
 #Region "Reading Functions"
     Public Function ReadSByte() As SByte
@@ -134,7 +138,8 @@ Public Class clsTES5ModFile
         SourceStream.Read(Data, 0, 2)
         Result.Size = BitConverter.ToUInt16(Data, 0)
 
-        Select Case Result.FieldType
+        ' Without the localized flag, FULL holds its text, read as EDID is.
+        Select Case If(Result.FieldType = "FULL" AndAlso Not Localized, "EDID", Result.FieldType)
             Case "EDID"
                 Result.Data = ""
                 Dim NextChar As Byte = CByte(SourceStream.ReadByte)
@@ -439,6 +444,7 @@ Public Class clsTES5ModFile
         Result.Revision = ReadUInteger()
         Result.Version = ReadUShort()
         Result.Unknown = ReadUShort()
+        Localized = (Result.Flags And &H80) <> 0
         Dim CurrentPosition As UInt32 = 0
         While CurrentPosition < Result.RecordSize
             Result.Fields.Add(ReadTES4Field())
