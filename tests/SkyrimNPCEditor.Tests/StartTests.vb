@@ -23,6 +23,38 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub BrowsingToSkyrimEsmLoadsTheGameFromItsFolder()
+        Dim Folder As String = NewFolder()
+        Dim Answer As New Timer With {.Interval = 100}
+        GameFiles.Main({Folder})
+        Unregister()
+        ' The file dialog is a window of its own: the timer types the file name into it and opens.
+        AddHandler Answer.Tick, Sub()
+                                    Dim Dialog As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(Open) TypeOf Open IsNot frmMain)
+                                    If Dialog Is Nothing Then Return
+                                    Answer.Stop()
+                                    Dim Controls As New List(Of Control) From {Dialog}
+                                    For Index As Integer = 0 To Int32.MaxValue
+                                        If Index = Controls.Count Then Exit For
+                                        Controls.AddRange(Controls(Index).Controls.Cast(Of Control))
+                                    Next
+                                    Controls.OfType(Of ComboBox).First(Function(Box) Box.DropDownStyle = ComboBoxStyle.DropDown).Text = Path.Combine(Folder, "Data", "Skyrim.esm")
+                                    Controls.OfType(Of Button).First(Function(Button) Button.Text = "Open").PerformClick()
+                                End Sub
+        Using Form As New frmMain
+            Form.Show()
+            Answer.Start()
+            Form.btnSelectFile.PerformClick()
+            Dim Deadline As Date = Now.AddSeconds(30)
+            While Form.pnlLoading.Visible AndAlso Now < Deadline
+                Application.DoEvents()
+                Threading.Thread.Sleep(5)
+            End While
+            Assert.Equal(4, Form.cboNPCs.Items.Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RegisteredGameLoadsNPCsAndEveryList()
         Using Form As frmMain = LoadedForm()
             ' Sorted by name; the NPC without FULL is not listed.
