@@ -2,8 +2,6 @@
 ' writes small made-up copies of Data\Skyrim.esm, Data\Strings\Skyrim_English.STRINGS and
 ' "Data\Skyrim - Meshes.bsa" into the folder named on its command line, in the layouts that the
 ' editor reads, and records that folder as "Installed Path", as the game's installer does.
-Imports System.IO
-Imports Microsoft.Win32
 
 Public Module GameFiles
 

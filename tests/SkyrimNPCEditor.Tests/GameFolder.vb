@@ -1,5 +1,3 @@
-Imports Microsoft.Win32
-
 ' The tests share one registry and one set of windows, so they run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
