@@ -869,7 +869,7 @@ Partial Class frmMain
         Me.tlpSkills.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 90.0!))
         Me.tlpSkills.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 40.0!))
         Me.tlpSkills.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 55.0!))
-        Me.tlpSkills.Controls.Add(Me.nudRestoration, 1, 9)
+        Me.tlpSkills.Controls.Add(Me.nudRestoration, 2, 9)
         Me.tlpSkills.Controls.Add(Me.lblRestoration, 1, 9)
         Me.tlpSkills.Controls.Add(Me.lblDestruction, 1, 8)
         Me.tlpSkills.Controls.Add(Me.lblAlteration, 1, 7)
