@@ -91,8 +91,8 @@ Partial Public Class clsNif
         Next
         UpdateStringList(SourceNif, SourceBlocks)
         ' Blocks from InsertOffset on move up by SourceBlocks.Count, so existing references are
-        ' adjusted. This runs only when inserting before an existing child.
-        If ChildOffset < Target.ChildCount Then EditIndices(InsertOffset, SourceBlocks.Count)
+        ' adjusted, whether the copy goes before a child or after Target's branch.
+        EditIndices(InsertOffset, SourceBlocks.Count)
         ' The copies' references are offset by the distance Source moves. Source at 4 inserted at
         ' 20 adds 16.
         EditIndices(SourceBlocks, CInt(InsertOffset - SourceNif.NiObjects.IndexOf(Source)))

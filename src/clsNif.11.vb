@@ -28,7 +28,7 @@ Partial Public Class clsNif
         Next
         UpdateStringList(SourceNif, NewBlocks)
 
-        If ChildOffset < Target.ChildCount Then EditIndices(TargetIndex, NewBlocks.Count)
+        EditIndices(TargetIndex, NewBlocks.Count)
 
         ' Copied references move by the distance between positions, e.g. Source at 5 and
         ' TargetIndex 12 give +7.

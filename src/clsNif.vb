@@ -154,7 +154,7 @@ Partial Public Class clsNif
         HeadStructure.HairLine = NiObjects(BlockIndex)
         HeadStructure.HairLineName = BlockName
         HeadStructure.HairLineStructure = GetHeadPartStructure(NiObjects(BlockIndex))
-      ElseIf BlockName.Contains("Hair") Then
+      ElseIf BlockName.Contains("Hair") And Not BlockName.Contains("HairShaved") Then
         HeadStructure.Hair = NiObjects(BlockIndex)
         HeadStructure.HairName = BlockName
         HeadStructure.HairStructure = GetHeadPartStructure(NiObjects(BlockIndex))

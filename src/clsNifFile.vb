@@ -34,7 +34,8 @@ Public Class clsNifFile
         Loop
     End Sub
     Private Function ReadSByte() As SByte
-        Return Convert.ToSByte(ReadRawByte())
+        Dim Value As Integer = ReadRawByte()
+        Return CSByte(If(Value > 127, Value - 256, Value))
     End Function
     Private Function ReadByte() As Byte
         Return CByte(ReadRawByte())
@@ -119,15 +120,13 @@ Public Class clsNifFile
     Private Sub WriteSByte(ByVal Target As SByte)
         Dim ByteData As Byte()
         ByteData = BitConverter.GetBytes(Target)
-        NifStream.Write(ByteData, 0, Count:=ByteData.Count)
+        NifStream.Write(ByteData, 0, Count:=1)
     End Sub
     Private Sub WriteByte(ByVal Target As Byte)
         NifStream.WriteByte(Target)
     End Sub
     Private Sub WriteChar(ByVal Target As Char)
-        Dim ByteData As Byte()
-        ByteData = BitConverter.GetBytes(Target)
-        NifStream.Write(ByteData, 0, Count:=ByteData.Count)
+        NifStream.WriteByte(Convert.ToByte(Target))
     End Sub
     Private Sub WriteShort(ByVal Target As Short)
         Dim ByteData As Byte()
@@ -1380,11 +1379,11 @@ Public Class clsNifFile
         ' at once and does not return to the caller.
         Do
             Try
-                ' The file is opened for read and write access. Any IOException here, such as a
-                ' sharing conflict, leads to the prompt below.
-                NifStream = File.Open(SourceFileName, FileMode.Open, FileAccess.ReadWrite)
+                ' The file is opened for reading. An IOException on a file that exists, such as
+                ' a sharing conflict, leads to the prompt below; a missing file goes to the caller.
+                NifStream = File.Open(SourceFileName, FileMode.Open, FileAccess.Read)
                 Exit Do
-            Catch ex As System.IO.IOException
+            Catch ex As System.IO.IOException When File.Exists(SourceFileName)
                 If MessageBox.Show(SourceFileName & vbNewLine & vbNewLine & "Another program has not release this file from use or has not close it after use. You can try again or close the program that is accessing this file.", "File in Use.", MessageBoxButtons.RetryCancel, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1) = System.Windows.Forms.DialogResult.Retry Then
                 Else
                     End
@@ -1396,40 +1395,43 @@ Public Class clsNifFile
         ' Only the twelve names below are parsed. A block of any other type reads no bytes and
         ' adds no entry, so the stream position and the NiObjects indices stay in line with the
         ' header only while every block is of a listed type.
-        I.NiHeader = GetNiHeader()
-        For j = 0 To I.NiHeader.BlockCount - 1
-            k = I.NiHeader.BlockTypes(I.NiHeader.BlockTypeIndices(j))
-            Select Case k
-                Case "BSFadeNode"
-                    I.NiObjects.Add(GetBSFadeNode())
-                Case "NiNode"
-                    I.NiObjects.Add(GetNiNode())
-                Case "NiTriShape"
-                    I.NiObjects.Add(GetNiTriShape())
-                Case "NiTriShapeData"
-                    I.NiObjects.Add(GetNiTriShapeData())
-                Case "NiSkinInstance"
-                    I.NiObjects.Add(GetNiSkinInstance())
-                Case "NiSkinData"
-                    I.NiObjects.Add(GetNiSkinData())
-                Case "NiSkinPartition"
-                    I.NiObjects.Add(GetNiSkinPartition())
-                Case "BSLightingShaderProperty"
-                    I.NiObjects.Add(GetBSLightingShaderProperty())
-                Case "BSShaderTextureSet"
-                    I.NiObjects.Add(GetBSShaderTextureSet())
-                Case "NiAlphaProperty"
-                    I.NiObjects.Add(GetNiAlphaProperty())
-                Case "BSDismemberSkinInstance"
-                    I.NiObjects.Add(GetBSDismemberSkinInstance())
-                Case "NiAdditionalGeometryData"
-                    I.NiObjects.Add(GetNiAdditionalGeometryData())
-            End Select
-        Next
-        I.NiFooter = GetNiFooter()
-        ' The stream is closed only after the footer has been read. UpdateHeadStructure then runs
-        ' on the parsed object with the stream already closed.
-        NifStream.Close()
+        ' The stream is closed once the footer has been read, or when a read fails on the way.
+        ' UpdateHeadStructure then runs on the parsed object with the stream already closed.
+        Try
+            I.NiHeader = GetNiHeader()
+            For j = 0 To I.NiHeader.BlockCount - 1
+                k = I.NiHeader.BlockTypes(I.NiHeader.BlockTypeIndices(j))
+                Select Case k
+                    Case "BSFadeNode"
+                        I.NiObjects.Add(GetBSFadeNode())
+                    Case "NiNode"
+                        I.NiObjects.Add(GetNiNode())
+                    Case "NiTriShape"
+                        I.NiObjects.Add(GetNiTriShape())
+                    Case "NiTriShapeData"
+                        I.NiObjects.Add(GetNiTriShapeData())
+                    Case "NiSkinInstance"
+                        I.NiObjects.Add(GetNiSkinInstance())
+                    Case "NiSkinData"
+                        I.NiObjects.Add(GetNiSkinData())
+                    Case "NiSkinPartition"
+                        I.NiObjects.Add(GetNiSkinPartition())
+                    Case "BSLightingShaderProperty"
+                        I.NiObjects.Add(GetBSLightingShaderProperty())
+                    Case "BSShaderTextureSet"
+                        I.NiObjects.Add(GetBSShaderTextureSet())
+                    Case "NiAlphaProperty"
+                        I.NiObjects.Add(GetNiAlphaProperty())
+                    Case "BSDismemberSkinInstance"
+                        I.NiObjects.Add(GetBSDismemberSkinInstance())
+                    Case "NiAdditionalGeometryData"
+                        I.NiObjects.Add(GetNiAdditionalGeometryData())
+                End Select
+            Next
+            I.NiFooter = GetNiFooter()
+        Finally
+            NifStream.Close()
+        End Try
         I.UpdateHeadStructure()
         Return I
     End Function
@@ -1492,40 +1494,43 @@ Public Class clsNifFile
 
         ' FileMode.Create truncates an existing file before anything is written.
         NifStream = File.Open(TargetFileName, FileMode.Create, FileAccess.Write)
-        WriteNiHeader(SourceNif.NiHeader)
-        For j = 0 To SourceNif.NiObjects.Count - 1
-            ' Type is read late bound, and the object is handed to the typed writer by implicit
-            ' conversion, so Type must name the class the object really is.
-            k = SourceNif.NiObjects(j).Type
-            If k = "BSFadeNode" Then
-                WriteBSFadeNode(SourceNif.NiObjects(j))
-            ElseIf k = "NiNode" Then
-                WriteNiNode(SourceNif.NiObjects(j))
-            ElseIf k = "NiTriShape" Then
-                WriteNiTriShape(SourceNif.NiObjects(j))
-            ElseIf k = "NiTriShapeData" Then
-                WriteNiTriShapeData(SourceNif.NiObjects(j))
-            ElseIf k = "NiSkinInstance" Then
-                WriteNiSkinInstance(SourceNif.NiObjects(j))
-            ElseIf k = "NiSkinData" Then
-                WriteNiSkinData(SourceNif.NiObjects(j))
-            ElseIf k = "NiSkinPartition" Then
-                WriteNiSkinPartition(SourceNif.NiObjects(j))
-            ElseIf k = "BSLightingShaderProperty" Then
-                WriteBSLightingShaderProperty(SourceNif.NiObjects(j))
-            ElseIf k = "BSShaderTextureSet" Then
-                WriteBSShaderTextureSet(SourceNif.NiObjects(j))
-            ElseIf k = "NiAlphaProperty" Then
-                WriteNiAlphaProperty(SourceNif.NiObjects(j))
-            ElseIf k = "BSDismemberSkinInstance" Then
-                WriteBSDismemberSkinInstance(SourceNif.NiObjects(j))
-            ElseIf k = "NiAdditionalGeometryData" Then
-                WriteNiAdditionalGeometryData(SourceNif.NiObjects(j))
-            End If
-        Next
-        ' The footer goes last, right after the final object.
-        WriteNiFooter(SourceNif.NiFooter)
-        NifStream.Close()
+        Try
+            WriteNiHeader(SourceNif.NiHeader)
+            For j = 0 To SourceNif.NiObjects.Count - 1
+                ' Type is read late bound, and the object is handed to the typed writer by implicit
+                ' conversion, so Type must name the class the object really is.
+                k = SourceNif.NiObjects(j).Type
+                If k = "BSFadeNode" Then
+                    WriteBSFadeNode(SourceNif.NiObjects(j))
+                ElseIf k = "NiNode" Then
+                    WriteNiNode(SourceNif.NiObjects(j))
+                ElseIf k = "NiTriShape" Then
+                    WriteNiTriShape(SourceNif.NiObjects(j))
+                ElseIf k = "NiTriShapeData" Then
+                    WriteNiTriShapeData(SourceNif.NiObjects(j))
+                ElseIf k = "NiSkinInstance" Then
+                    WriteNiSkinInstance(SourceNif.NiObjects(j))
+                ElseIf k = "NiSkinData" Then
+                    WriteNiSkinData(SourceNif.NiObjects(j))
+                ElseIf k = "NiSkinPartition" Then
+                    WriteNiSkinPartition(SourceNif.NiObjects(j))
+                ElseIf k = "BSLightingShaderProperty" Then
+                    WriteBSLightingShaderProperty(SourceNif.NiObjects(j))
+                ElseIf k = "BSShaderTextureSet" Then
+                    WriteBSShaderTextureSet(SourceNif.NiObjects(j))
+                ElseIf k = "NiAlphaProperty" Then
+                    WriteNiAlphaProperty(SourceNif.NiObjects(j))
+                ElseIf k = "BSDismemberSkinInstance" Then
+                    WriteBSDismemberSkinInstance(SourceNif.NiObjects(j))
+                ElseIf k = "NiAdditionalGeometryData" Then
+                    WriteNiAdditionalGeometryData(SourceNif.NiObjects(j))
+                End If
+            Next
+            ' The footer goes last, right after the final object.
+            WriteNiFooter(SourceNif.NiFooter)
+        Finally
+            NifStream.Close()
+        End Try
     End Sub
 
 End Class

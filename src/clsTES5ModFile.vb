@@ -9,7 +9,8 @@ Public Class clsTES5ModFile
 
 #Region "Reading Functions"
     Public Function ReadSByte() As SByte
-        Return Convert.ToSByte(TES5ModStream.ReadByte)
+        Dim Value As Integer = TES5ModStream.ReadByte
+        Return CSByte(If(Value > 127, Value - 256, Value))
     End Function
     Public Function ReadByte() As Byte
         Return CByte(TES5ModStream.ReadByte)
@@ -151,7 +152,7 @@ Public Class clsTES5ModFile
                 ReDim Data(1)
                 SourceStream.Read(Data, 0, 2)
                 Result.Data = BitConverter.ToInt16(Data, 0)
-            Case "FULL", "RNAM", "SPLO", "SCRI", "COCT", "PKID", "CNAM", "PNAM", "VTCK", "HCLF", "ZNAM", "DOFT", "SOFT", "CRIF", "FTST"
+            Case "FULL", "RNAM", "SPCT", "SPLO", "SCRI", "COCT", "PKID", "CNAM", "PNAM", "VTCK", "HCLF", "ZNAM", "DOFT", "SOFT", "CRIF", "FTST"
                 ReDim Data(3)
                 SourceStream.Read(Data, 0, 4)
                 Result.Data = BitConverter.ToUInt32(Data, 0)
@@ -211,14 +212,13 @@ Public Class clsTES5ModFile
 #Region "Writing Functions"
     Public Sub WriteSByte(ByVal Target As SByte)
         Dim OutputBytes() As Byte = BitConverter.GetBytes(CShort(Target))
-        TES5ModStream.Write(OutputBytes, 0, OutputBytes.Count)
+        TES5ModStream.Write(OutputBytes, 0, 1)
     End Sub
     Public Sub WriteByte(ByVal Target As Byte)
         TES5ModStream.WriteByte(Target)
     End Sub
     Public Sub WriteChar(ByVal Target As Char)
-        Dim OutputBytes() As Byte = BitConverter.GetBytes(Target)
-        TES5ModStream.Write(OutputBytes, 0, OutputBytes.Count)
+        TES5ModStream.WriteByte(Convert.ToByte(Target))
     End Sub
     Public Sub WriteShort(ByVal Target As Short)
         Dim OutputBytes() As Byte = BitConverter.GetBytes(Target)
@@ -278,12 +278,12 @@ Public Class clsTES5ModFile
     Public Sub WriteNPCField(ByVal SourceField As clsField)
         WriteType(SourceField.FieldType)
         WriteUShort(SourceField.Size)
-        Select Case SourceField.FieldType
-            Case "EDID", "FULL", "SHRT"
+        Select Case If(TypeOf SourceField.Data Is String, "EDID", SourceField.FieldType)
+            Case "EDID"
                 WriteZString(CStr(SourceField.Data))
             Case "NAM5"
                 WriteShort(CShort(SourceField.Data))
-            Case "RNAM", "SPCT", "SPLO", "SCRI", "COCT", "PKID", "CNAM", "PNAM", "VTCK", "HCLF", "ZNAM", "DOFT", "SOFT", "CRIF", "FTST"
+            Case "FULL", "RNAM", "SPCT", "SPLO", "SCRI", "COCT", "PKID", "CNAM", "PNAM", "VTCK", "HCLF", "ZNAM", "DOFT", "SOFT", "CRIF", "FTST"
                 WriteUInteger(CUInt(SourceField.Data))
             Case "NAM6", "NAM7", "NAM8"
                 WriteInteger(CInt(SourceField.Data))
@@ -479,6 +479,7 @@ Public Class clsTES5ModFile
     Public Sub WriteNPCRecord(ByVal Source As clsRecord)
         If Source.Flags And 262144 Then
             Source.Flags -= 262144
+            Source.RecordSize = Source.GetSize - 24
         End If
         WriteType(Source.Type)
         WriteUInteger(Source.RecordSize)

@@ -42,7 +42,8 @@ Partial Public Class frmMain
                 SkyrimESMPath = SkyrimInstalledPath & "Data\Skyrim.esm"
 
                 Dim tmpString As String
-                Dim StringDir() As String = Directory.GetFiles(SkyrimInstalledPath & "Data\Strings\")
+                ' Without a Strings folder there are no files to match, and the strings dialog is shown.
+                Dim StringDir() As String = If(Directory.Exists(SkyrimInstalledPath & "Data\Strings\"), Directory.GetFiles(SkyrimInstalledPath & "Data\Strings\"), New String() {})
                 For i As Integer = 0 To StringDir.Length - 1
                     ' The name is lowercased so the match ignores case; for example,
                     ' "Skyrim_English.STRINGS" matches.

@@ -6,6 +6,11 @@ Partial Public Class frmMain
 
     Private Sub cboNPCs_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboNPCs.SelectedIndexChanged
         cboNPCs.SelectionLength = 0
+        ' With no item selected there is no form ID to read, and the details are disabled.
+        If cboNPCs.SelectedIndex = -1 Then
+            tbcNPCDetails.Enabled = False
+            Return
+        End If
         Dim sFormID As String = CType(cboNPCs.SelectedItem, String)
 
         ' The form ID is the text after the first "[" with the last character dropped, so
@@ -219,6 +224,7 @@ Partial Public Class frmMain
             ' from its list container.
             RemoveHandler btnSender.Click, AddressOf btnGenericDelete_Click
             btnSender.Parent.Parent.Controls.Remove(btnSender.Parent)
+            btnSender.Parent.Dispose()
             ' The timer was stopped above and is not restarted here, so no tick touches the
             ' removed button.
             DeleteTarget = Nothing

@@ -49,8 +49,11 @@ Partial Public Class frmMain
             TES5Mod = New clsTES5ModFile
             ' FileMode.Create overwrites an existing file of the same name.
             TES5Mod.TES5ModStream = New IO.FileStream(sfdSave.FileName, IO.FileMode.Create)
-            TES5Mod.WriteESPFile(CurrentNPC)
-            TES5Mod.TES5ModStream.Close()
+            Try
+                TES5Mod.WriteESPFile(CurrentNPC)
+            Finally
+                TES5Mod.TES5ModStream.Close()
+            End Try
 
             ' The message mentions the mesh folder only when a mesh was actually written.
             If NewNif IsNot Nothing Then

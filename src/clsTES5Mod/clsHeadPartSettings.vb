@@ -38,7 +38,7 @@ Namespace clsTES5Mod
 
                     ElseIf TypeOf SourceNif.NiObjects(SourceMesh.PropertyIndex(i)) Is clsNiAlphaProperty Then
                         Dim alphaProp As clsNiAlphaProperty = SourceNif.NiObjects(SourceMesh.PropertyIndex(i))
-                        Threshold = &H80
+                        Threshold = alphaProp.Threshold
                     End If
                 End If
             Next
@@ -50,6 +50,7 @@ Namespace clsTES5Mod
             tmpNew.ShaderFlags1 = ShaderFlags1
             tmpNew.ShaderFlags2 = ShaderFlags2
             tmpNew.Threshold = Threshold
+            tmpNew.Color = Color
             Return tmpNew
         End Function
     End Class

@@ -72,7 +72,7 @@ Public Class CreateModTests
             ' ACBS &H80010 gains essential (&H2); auto level and stance stay.
             Assert.Equal({&H12, 0, 8, 0}, CType(Fields(NPC, "ACBS")(0), Byte()).Take(4).Select(Function(Value) CInt(Value)))
             Assert.Equal({"5C84D/1", "72834/3"}, Fields(NPC, "SNAM").Select(AddressOf Describe))
-            Assert.Equal("02-00-00-00", Describe(Fields(NPC, "SPCT")(0)))
+            Assert.Equal({2UI}, Fields(NPC, "SPCT"))
             Assert.Equal({&H12FCCUI, &H12FCDUI}, Fields(NPC, "SPLO"))
             Assert.Equal({"1397E/5"}, Fields(NPC, "CNTO").Select(AddressOf Describe))
             Assert.Equal({1UI}, Fields(NPC, "COCT"))
@@ -97,7 +97,7 @@ Public Class CreateModTests
 
             Dim NPC As clsRecord = WriteAndReadPlugin(Form.CloneCurrentNPC())
 
-            Assert.Equal("01-00-00-00", Describe(Fields(NPC, "SPCT")(0)))
+            Assert.Equal({1UI}, Fields(NPC, "SPCT"))
             Assert.Equal({&H12FCCUI}, Fields(NPC, "SPLO"))
             Assert.Equal({&H1C5E8UI, &H1C5F8UI, &HE8C70UI}, Fields(NPC, "PNAM").Cast(Of UInteger).OrderBy(Function(ID) ID))
             Assert.Empty(Fields(NPC, "SOFT"))
@@ -128,7 +128,22 @@ Public Class CreateModTests
             Assert.Equal("HairMaleNord01", Nif.HeadStructure.HairName)
             Color = Nif.HeadStructure.HairStructure.Shader.T6Unknown
             Assert.Equal({0.06F, 0.05F, 0.05F}, {Color.R, Color.G, Color.B})
+
+            ' A part named as shaved hair is not taken for hair.
+            Nif.NiHeader.Strings(Nif.NiHeader.Strings.IndexOf(Nif.HeadStructure.HairName)) = "HairShavedMaleNord01"
+            Dim Renamed As New clsNif With {.NiHeader = Nif.NiHeader, .NiObjects = Nif.NiObjects}
+            Renamed.UpdateHeadStructure()
+            Assert.Equal("HairShavedMaleNord01", Renamed.HeadStructure.HairShavedName)
+            Assert.Null(Renamed.HeadStructure.Hair)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub AMeshThatEndsTooSoonIsClosedWhenItsReadFails()
+        Dim Mesh As String = Path.Combine(NewFolder(), "short.nif")
+        File.WriteAllText(Mesh, "Gamebryo File Format, Version 20.2.0.7" & vbLf)
+        Assert.Throws(Of EndOfStreamException)(Sub() Call New clsNifFile().GetNif(Mesh))
+        File.Open(Mesh, FileMode.Open, FileAccess.ReadWrite).Close()
     End Sub
 
     <Fact>

@@ -38,6 +38,10 @@ Public Class EditTests
             Assert.Equal({"--NONE--"}, Form.cboAFacialHair.Items.Cast(Of String))
             Assert.False(Form.cboAFacialHair.Enabled)
             Assert.Equal("ComplexionNordFemale01", Form.cboAComplexion.SelectedItem)
+
+            ' With no NPC chosen the tabs are disabled.
+            Form.cboNPCs.SelectedIndex = -1
+            Assert.False(Form.tbcNPCDetails.Enabled)
         End Using
     End Sub
 

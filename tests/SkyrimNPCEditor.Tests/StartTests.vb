@@ -77,4 +77,16 @@ Public Class StartTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub WithoutAStringsFolderTheStartAsksForTheStringsFile()
+        Dim Folder As String = NewFolder()
+        GameFiles.Main({Folder})
+        Directory.Delete(Path.Combine(Folder, "Data", "Strings"), True)
+        Using Form As New frmMain
+            Form.Show()
+            Assert.True(Form.tlpFileLoad.Visible)
+            Assert.Equal("Please locate the strings file according to your game's language.", Form.lblLoadMessage.Text)
+        End Using
+    End Sub
+
 End Class
