@@ -479,8 +479,9 @@ Public Class clsTES5ModFile
     Public Sub WriteNPCRecord(ByVal Source As clsRecord)
         If Source.Flags And 262144 Then
             Source.Flags -= 262144
-            Source.RecordSize = Source.GetSize - 24
         End If
+        ' The record is written uncompressed, so its size is its fields' bytes.
+        Source.RecordSize = Source.GetSize - 24
         WriteType(Source.Type)
         WriteUInteger(Source.RecordSize)
         WriteUInteger(Source.Flags)

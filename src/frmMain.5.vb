@@ -172,12 +172,8 @@ Partial Public Class frmMain
             End Select
         Next iFieldLoop
 
-        ' Details stay disabled unless an NPC is actually selected.
-        If cboNPCs.SelectedIndex > -1 Then
-            tbcNPCDetails.Enabled = True
-        Else
-            tbcNPCDetails.Enabled = False
-        End If
+        ' An NPC is selected here, as the check at the top returns without one.
+        tbcNPCDetails.Enabled = True
     End Sub
 
     Private Sub btnFactionAdd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnFactionAdd.Click

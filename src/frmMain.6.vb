@@ -203,12 +203,10 @@ Partial Public Class frmMain
             .Concat(BitConverter.GetBytes(CInt(nudANoseType.Value))).Concat(BitConverter.GetBytes(CInt(nudALipsType.Value))).ToArray
         ReplaceNPCFields(NewNPC, New List(Of clsField) From {New clsField With {.FieldType = "NAMA", .Data = Data}}, Function(Field) Field.FieldType = "NAMA")
 
-        ' WriteNPCRecord writes Size and RecordSize as they stand: each Size is its payload's byte
-        ' count, and RecordSize leaves out the 24-byte record header.
+        ' WriteNPCField writes each Size as it stands, so each is set to its payload's byte count.
         For lpIndex = 0 To NewNPC.Fields.Count - 1
             NewNPC.Fields(lpIndex).Size = NewNPC.Fields(lpIndex).GetSize - 6
         Next
-        NewNPC.RecordSize = NewNPC.GetSize - 24
 
         Return NewNPC
     End Function
