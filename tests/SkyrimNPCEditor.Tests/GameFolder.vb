@@ -26,13 +26,20 @@ Public Module GameFolder
         Dim Form As New frmMain
         GameFiles.Main({NewFolder()})
         Form.Show()
+        WaitForLoading(Form)
+        Return Form
+    End Function
+
+    ''' <summary>
+    ''' Lets the form's background loading run until its loading panel hides, for at most 30 seconds.
+    ''' </summary>
+    Public Sub WaitForLoading(ByVal Form As frmMain)
         Dim Deadline As Date = Now.AddSeconds(30)
         While Form.pnlLoading.Visible AndAlso Now < Deadline
             Application.DoEvents()
             Threading.Thread.Sleep(5)
         End While
-        Return Form
-    End Function
+    End Sub
 
     ''' <summary>
     ''' Picks the NPC whose item in the NPC list ends with this editor ID in brackets.

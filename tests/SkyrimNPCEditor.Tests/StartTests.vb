@@ -45,11 +45,7 @@ Public Class StartTests
             Form.Show()
             Answer.Start()
             Form.btnSelectFile.PerformClick()
-            Dim Deadline As Date = Now.AddSeconds(30)
-            While Form.pnlLoading.Visible AndAlso Now < Deadline
-                Application.DoEvents()
-                Threading.Thread.Sleep(5)
-            End While
+            WaitForLoading(Form)
             Assert.Equal(4, Form.cboNPCs.Items.Count)
         End Using
     End Sub
