@@ -187,111 +187,111 @@ Public Class clsNifFile
     ''' bone-index bytes.
     ''' </summary>
     Private Function GetSkinPartitionBlock() As clsSkinPartitionBlock
-        Dim I As clsSkinPartitionBlock
+        Dim Result As clsSkinPartitionBlock
         Dim j As Integer
         Dim k As Integer
         Dim m As Integer
-        Dim Temp As List(Of Single)
+        Dim NewVertexWeights As List(Of Single)
         Dim n As Integer
         Dim r As Integer
         Dim t As Integer
         Dim u As Integer
-        Dim v As List(Of Byte)
+        Dim NewBoneIndices As List(Of Byte)
         Dim w As Integer
-        I = New clsSkinPartitionBlock
-        I.VertexCount = ReadUShort()
-        I.TriangleCount = ReadUShort()
-        I.BoneCount = ReadUShort()
-        I.StripCount = ReadUShort()
-        I.WeightPerVertexCount = ReadUShort()
-        For j = 0 To I.BoneCount - 1
-            I.Bones.Add(ReadUShort())
+        Result = New clsSkinPartitionBlock
+        Result.VertexCount = ReadUShort()
+        Result.TriangleCount = ReadUShort()
+        Result.BoneCount = ReadUShort()
+        Result.StripCount = ReadUShort()
+        Result.WeightPerVertexCount = ReadUShort()
+        For j = 0 To Result.BoneCount - 1
+            Result.Bones.Add(ReadUShort())
         Next
-        I.HasVertexMap = ReadByte()
-        If I.HasVertexMap = 1 Then
-            For k = 0 To I.VertexCount - 1
-                I.VertexMaps.Add(ReadUShort())
+        Result.HasVertexMap = ReadByte()
+        If Result.HasVertexMap = 1 Then
+            For k = 0 To Result.VertexCount - 1
+                Result.VertexMaps.Add(ReadUShort())
             Next
         End If
-        I.HasVertexWeight = ReadByte()
-        If I.HasVertexWeight = 1 Then
-            For m = 0 To I.VertexCount - 1
-                Temp = New List(Of Single)
-                For n = 0 To I.WeightPerVertexCount - 1
-                    Temp.Add(ReadSingle)
+        Result.HasVertexWeight = ReadByte()
+        If Result.HasVertexWeight = 1 Then
+            For m = 0 To Result.VertexCount - 1
+                NewVertexWeights = New List(Of Single)
+                For n = 0 To Result.WeightPerVertexCount - 1
+                    NewVertexWeights.Add(ReadSingle)
                 Next
-                I.VertexWeights.Add(Temp)
+                Result.VertexWeights.Add(NewVertexWeights)
             Next
         End If
-        For r = 0 To I.StripCount - 1
-            I.StripLengths.Add(ReadUShort)
+        For r = 0 To Result.StripCount - 1
+            Result.StripLengths.Add(ReadUShort)
         Next
-        I.HasFaces = ReadByte()
+        Result.HasFaces = ReadByte()
         ' Triangles are present only when the flag is 1 and the block has no strips. With strips,
         ' only the strip lengths are read. The writer tests the same condition, so the byte layout
         ' round-trips.
-        If I.HasFaces = 1 And I.StripCount = 0 Then
-            For t = 0 To I.TriangleCount - 1
+        If Result.HasFaces = 1 And Result.StripCount = 0 Then
+            For t = 0 To Result.TriangleCount - 1
                 Dim NewTri As New clsTriangle
                 NewTri.P1 = ReadUShort
                 NewTri.P2 = ReadUShort
                 NewTri.P3 = ReadUShort
-                I.Triangles.Add(NewTri)
+                Result.Triangles.Add(NewTri)
             Next
         End If
-        I.HasBoneIndices = ReadByte()
-        If I.HasBoneIndices = 1 Then
-            For u = 0 To I.VertexCount - 1
-                v = New List(Of Byte)
-                For w = 0 To I.WeightPerVertexCount - 1
-                    v.Add(ReadByte())
+        Result.HasBoneIndices = ReadByte()
+        If Result.HasBoneIndices = 1 Then
+            For u = 0 To Result.VertexCount - 1
+                NewBoneIndices = New List(Of Byte)
+                For w = 0 To Result.WeightPerVertexCount - 1
+                    NewBoneIndices.Add(ReadByte())
                 Next
-                I.BoneIndices.Add(v)
+                Result.BoneIndices.Add(NewBoneIndices)
             Next
         End If
-        I.Unknown = ReadUShort()
-        Return I
+        Result.Unknown = ReadUShort()
+        Return Result
     End Function
     Private Function GetAdditionalDataInfo() As clsAdditionalDataInfo
-        Dim I As clsAdditionalDataInfo
-        I = New clsAdditionalDataInfo
-        I.DataType = ReadInteger()
-        I.ChannelBytesPerElementCount = ReadInteger()
-        I.ChannelByteCount = ReadInteger()
-        I.TotalBytesPerElementCount = ReadInteger()
-        I.BlockIndex = ReadInteger()
-        I.ChannelOffset = ReadInteger()
-        I.Unknown = ReadByte()
-        Return I
+        Dim Result As clsAdditionalDataInfo
+        Result = New clsAdditionalDataInfo
+        Result.DataType = ReadInteger()
+        Result.ChannelBytesPerElementCount = ReadInteger()
+        Result.ChannelByteCount = ReadInteger()
+        Result.TotalBytesPerElementCount = ReadInteger()
+        Result.BlockIndex = ReadInteger()
+        Result.ChannelOffset = ReadInteger()
+        Result.Unknown = ReadByte()
+        Return Result
     End Function
     Private Function GetAdditionalDataBlock() As clsAdditionalDataBlock
-        Dim I As clsAdditionalDataBlock
+        Dim Result As clsAdditionalDataBlock
         Dim j As Integer
         Dim k As Integer
         Dim m As Integer
         Dim Temp As List(Of Byte)
         Dim n As Integer
-        I = New clsAdditionalDataBlock
-        I.HasData = ReadByte()
-        I.BlockSize = ReadInteger()
-        I.BlockCount = ReadInteger()
-        For j = 0 To I.BlockCount - 1
-            I.BlockOffsets.Add(ReadInteger())
+        Result = New clsAdditionalDataBlock
+        Result.HasData = ReadByte()
+        Result.BlockSize = ReadInteger()
+        Result.BlockCount = ReadInteger()
+        For j = 0 To Result.BlockCount - 1
+            Result.BlockOffsets.Add(ReadInteger())
         Next
-        I.DataCount = ReadInteger()
-        For k = 0 To I.DataCount - 1
-            I.DataSizes.Add(ReadInteger())
+        Result.DataCount = ReadInteger()
+        For k = 0 To Result.DataCount - 1
+            Result.DataSizes.Add(ReadInteger())
         Next
         ' Each data entry is read as BlockSize bytes. DataSizes is stored but does not set how
         ' many bytes are read. Example: DataCount 3 and BlockSize 8 read 24 bytes.
-        For m = 0 To I.DataCount - 1
+        For m = 0 To Result.DataCount - 1
             Temp = New List(Of Byte)
-            For n = 0 To I.BlockSize - 1
+            For n = 0 To Result.BlockSize - 1
                 Temp.Add(ReadByte())
             Next
-            I.Data.Add(Temp)
+            Result.Data.Add(Temp)
         Next
-        Return I
+        Return Result
     End Function
     ''' <summary>
     ''' Header fields are read in a fixed order. The type names come before the per-block arrays.
@@ -300,192 +300,192 @@ Public Class clsNifFile
     ''' sizes.
     ''' </summary>
     Private Function GetNiHeader() As clsNiHeader
-        Dim I As clsNiHeader
+        Dim Result As clsNiHeader
         Dim j As Integer
         Dim k As Integer
         Dim m As Integer
         Dim n As Integer
-        I = New clsNiHeader
+        Result = New clsNiHeader
         ' This is the text up to the first linefeed. ReadLine drops the linefeed and WriteLine
         ' adds it back.
-        I.HeaderString = ReadLine()
-        I.Version = ReadUInteger()
-        I.EndianType = ReadByte()
-        I.UserVersion = ReadUInteger()
-        I.BlockCount = ReadUInteger()
-        I.UserVersion2 = ReadUInteger()
-        I.Creator = ReadShortString()
-        I.ExportInfo1 = ReadShortString()
-        I.ExportInfo2 = ReadShortString()
-        I.BlockTypeCount = ReadUShort()
-        For j = 0 To I.BlockTypeCount - 1
-            I.BlockTypes.Add(ReadString())
+        Result.HeaderString = ReadLine()
+        Result.Version = ReadUInteger()
+        Result.EndianType = ReadByte()
+        Result.UserVersion = ReadUInteger()
+        Result.BlockCount = ReadUInteger()
+        Result.UserVersion2 = ReadUInteger()
+        Result.Creator = ReadShortString()
+        Result.ExportInfo1 = ReadShortString()
+        Result.ExportInfo2 = ReadShortString()
+        Result.BlockTypeCount = ReadUShort()
+        For j = 0 To Result.BlockTypeCount - 1
+            Result.BlockTypes.Add(ReadString())
         Next
-        For k = 0 To I.BlockCount - 1
-            I.BlockTypeIndices.Add(ReadUShort())
+        For k = 0 To Result.BlockCount - 1
+            Result.BlockTypeIndices.Add(ReadUShort())
         Next
-        For m = 0 To I.BlockCount - 1
-            I.BlockSizes.Add(ReadUInteger())
+        For m = 0 To Result.BlockCount - 1
+            Result.BlockSizes.Add(ReadUInteger())
         Next
-        I.StringCount = ReadUInteger()
+        Result.StringCount = ReadUInteger()
         ' MaxStringLength is kept as read and does not limit the ReadString calls below.
-        I.MaxStringLength = ReadUInteger()
-        For n = 0 To I.StringCount - 1
-            I.Strings.Add(ReadString())
+        Result.MaxStringLength = ReadUInteger()
+        For n = 0 To Result.StringCount - 1
+            Result.Strings.Add(ReadString())
         Next
-        I.Unknown = ReadUInteger()
-        Return I
+        Result.Unknown = ReadUInteger()
+        Return Result
     End Function
     ''' <summary>
     ''' The footer follows the last block directly.
     ''' </summary>
     Private Function GetNiFooter() As clsNiFooter
-        Dim I As clsNiFooter
+        Dim Result As clsNiFooter
         Dim j As Integer
-        I = New clsNiFooter
-        I.RootCount = ReadUInteger()
-        For j = 0 To I.RootCount - 1
-            I.Roots.Add(ReadInteger)
+        Result = New clsNiFooter
+        Result.RootCount = ReadUInteger()
+        For j = 0 To Result.RootCount - 1
+            Result.Roots.Add(ReadInteger)
         Next
-        Return I
+        Return Result
     End Function
     ''' <summary>
     ''' BSFadeNode and NiNode share the same field layout here. Keep GetNiNode, WriteBSFadeNode and
     ''' WriteNiNode in step when one of them changes.
     ''' </summary>
     Private Function GetBSFadeNode() As clsBSFadeNode
-        Dim I As clsBSFadeNode
+        Dim Result As clsBSFadeNode
         Dim j As Integer
         Dim k As Integer
         Dim m As Integer
-        I = New clsBSFadeNode
-        I.NameIndex = ReadUInteger()
-        I.ExtraDataListCount = ReadUInteger
-        For j = 0 To I.ExtraDataListCount - 1
-            I.ExtraDataListIndex.Add(ReadInteger())
+        Result = New clsBSFadeNode
+        Result.NameIndex = ReadUInteger()
+        Result.ExtraDataListCount = ReadUInteger
+        For j = 0 To Result.ExtraDataListCount - 1
+            Result.ExtraDataListIndex.Add(ReadInteger())
         Next
-        I.ControllerIndex = ReadInteger()
-        I.Flags = ReadUShort()
-        I.Unknown = ReadUShort()
-        I.Translation.X = ReadSingle()
-        I.Translation.Y = ReadSingle()
-        I.Translation.Z = ReadSingle()
+        Result.ControllerIndex = ReadInteger()
+        Result.Flags = ReadUShort()
+        Result.Unknown = ReadUShort()
+        Result.Translation.X = ReadSingle()
+        Result.Translation.Y = ReadSingle()
+        Result.Translation.Z = ReadSingle()
         ' Rotation is nine singles in the order X1, Y1, Z1, X2, Y2, Z2, X3, Y3, Z3. Every reader
         ' and writer of a node uses this same order.
-        I.Rotation.X1 = ReadSingle()
-        I.Rotation.Y1 = ReadSingle()
-        I.Rotation.Z1 = ReadSingle()
-        I.Rotation.X2 = ReadSingle()
-        I.Rotation.Y2 = ReadSingle()
-        I.Rotation.Z2 = ReadSingle()
-        I.Rotation.X3 = ReadSingle()
-        I.Rotation.Y3 = ReadSingle()
-        I.Rotation.Z3 = ReadSingle()
-        I.Scale = ReadSingle()
-        I.CollisionObjectIndex = ReadInteger
-        I.ChildCount = ReadUInteger
-        For k = 0 To I.ChildCount - 1
-            I.ChildrenIndex.Add(ReadInteger())
+        Result.Rotation.X1 = ReadSingle()
+        Result.Rotation.Y1 = ReadSingle()
+        Result.Rotation.Z1 = ReadSingle()
+        Result.Rotation.X2 = ReadSingle()
+        Result.Rotation.Y2 = ReadSingle()
+        Result.Rotation.Z2 = ReadSingle()
+        Result.Rotation.X3 = ReadSingle()
+        Result.Rotation.Y3 = ReadSingle()
+        Result.Rotation.Z3 = ReadSingle()
+        Result.Scale = ReadSingle()
+        Result.CollisionObjectIndex = ReadInteger
+        Result.ChildCount = ReadUInteger
+        For k = 0 To Result.ChildCount - 1
+            Result.ChildrenIndex.Add(ReadInteger())
         Next
-        I.EffectsCount = ReadUInteger
-        For m = 0 To I.EffectsCount - 1
-            I.EffectsIndex.Add(ReadInteger())
+        Result.EffectsCount = ReadUInteger
+        For m = 0 To Result.EffectsCount - 1
+            Result.EffectsIndex.Add(ReadInteger())
         Next
-        Return I
+        Return Result
     End Function
     Private Function GetNiNode() As clsNiNode
-        Dim I As clsNiNode
+        Dim Result As clsNiNode
         Dim j As Integer
         Dim k As Integer
         Dim m As Integer
-        I = New clsNiNode
-        I.NameIndex = ReadUInteger()
-        I.ExtraDataListCount = ReadUInteger
-        For j = 0 To I.ExtraDataListCount - 1
-            I.ExtraDataListIndex.Add(ReadInteger())
+        Result = New clsNiNode
+        Result.NameIndex = ReadUInteger()
+        Result.ExtraDataListCount = ReadUInteger
+        For j = 0 To Result.ExtraDataListCount - 1
+            Result.ExtraDataListIndex.Add(ReadInteger())
         Next
-        I.ControllerIndex = ReadInteger()
-        I.Flags = ReadUShort()
-        I.Unknown = ReadUShort()
-        I.Translation.X = ReadSingle()
-        I.Translation.Y = ReadSingle()
-        I.Translation.Z = ReadSingle()
-        I.Rotation.X1 = ReadSingle()
-        I.Rotation.Y1 = ReadSingle()
-        I.Rotation.Z1 = ReadSingle()
-        I.Rotation.X2 = ReadSingle()
-        I.Rotation.Y2 = ReadSingle()
-        I.Rotation.Z2 = ReadSingle()
-        I.Rotation.X3 = ReadSingle()
-        I.Rotation.Y3 = ReadSingle()
-        I.Rotation.Z3 = ReadSingle()
-        I.Scale = ReadSingle()
-        I.CollisionObjectIndex = ReadInteger
-        I.ChildCount = ReadUInteger
-        For k = 0 To I.ChildCount - 1
-            I.ChildrenIndex.Add(ReadInteger())
+        Result.ControllerIndex = ReadInteger()
+        Result.Flags = ReadUShort()
+        Result.Unknown = ReadUShort()
+        Result.Translation.X = ReadSingle()
+        Result.Translation.Y = ReadSingle()
+        Result.Translation.Z = ReadSingle()
+        Result.Rotation.X1 = ReadSingle()
+        Result.Rotation.Y1 = ReadSingle()
+        Result.Rotation.Z1 = ReadSingle()
+        Result.Rotation.X2 = ReadSingle()
+        Result.Rotation.Y2 = ReadSingle()
+        Result.Rotation.Z2 = ReadSingle()
+        Result.Rotation.X3 = ReadSingle()
+        Result.Rotation.Y3 = ReadSingle()
+        Result.Rotation.Z3 = ReadSingle()
+        Result.Scale = ReadSingle()
+        Result.CollisionObjectIndex = ReadInteger
+        Result.ChildCount = ReadUInteger
+        For k = 0 To Result.ChildCount - 1
+            Result.ChildrenIndex.Add(ReadInteger())
         Next
-        I.EffectsCount = ReadUInteger()
-        For m = 0 To I.EffectsCount - 1
-            I.EffectsIndex.Add(ReadInteger())
+        Result.EffectsCount = ReadUInteger()
+        For m = 0 To Result.EffectsCount - 1
+            Result.EffectsIndex.Add(ReadInteger())
         Next
-        Return I
+        Return Result
     End Function
     ''' <summary>
     ''' MaterialNameIndex and MaterialExtraDataIndex are two runs of MaterialCount entries each, and
     ''' they are not interleaved.
     ''' </summary>
     Private Function GetNiTriShape() As clsNiTriShape
-        Dim I As clsNiTriShape
+        Dim Result As clsNiTriShape
         Dim j As Integer
         Dim k As Integer
         Dim m As Integer
-        I = New clsNiTriShape
-        I.NameIndex = ReadUInteger()
-        I.ExtraDataListCount = ReadUInteger
-        For j = 0 To I.ExtraDataListCount - 1
-            I.ExtraDataListIndex.Add(ReadInteger())
+        Result = New clsNiTriShape
+        Result.NameIndex = ReadUInteger()
+        Result.ExtraDataListCount = ReadUInteger
+        For j = 0 To Result.ExtraDataListCount - 1
+            Result.ExtraDataListIndex.Add(ReadInteger())
         Next
-        I.ControllerIndex = ReadInteger()
-        I.Flags = ReadUShort()
-        I.Unknown = ReadUShort()
-        I.Translation.X = ReadSingle()
-        I.Translation.Y = ReadSingle()
-        I.Translation.Z = ReadSingle()
-        I.Rotation.X1 = ReadSingle()
-        I.Rotation.Y1 = ReadSingle()
-        I.Rotation.Z1 = ReadSingle()
-        I.Rotation.X2 = ReadSingle()
-        I.Rotation.Y2 = ReadSingle()
-        I.Rotation.Z2 = ReadSingle()
-        I.Rotation.X3 = ReadSingle()
-        I.Rotation.Y3 = ReadSingle()
-        I.Rotation.Z3 = ReadSingle()
-        I.Scale = ReadSingle()
-        I.CollisionObjectIndex = ReadInteger()
-        I.DataIndex = ReadInteger()
-        I.SkinInstanceIndex = ReadInteger()
-        I.MaterialCount = ReadUInteger()
-        For k = 0 To I.MaterialCount - 1
-            I.MaterialNameIndex.Add(ReadInteger())
+        Result.ControllerIndex = ReadInteger()
+        Result.Flags = ReadUShort()
+        Result.Unknown = ReadUShort()
+        Result.Translation.X = ReadSingle()
+        Result.Translation.Y = ReadSingle()
+        Result.Translation.Z = ReadSingle()
+        Result.Rotation.X1 = ReadSingle()
+        Result.Rotation.Y1 = ReadSingle()
+        Result.Rotation.Z1 = ReadSingle()
+        Result.Rotation.X2 = ReadSingle()
+        Result.Rotation.Y2 = ReadSingle()
+        Result.Rotation.Z2 = ReadSingle()
+        Result.Rotation.X3 = ReadSingle()
+        Result.Rotation.Y3 = ReadSingle()
+        Result.Rotation.Z3 = ReadSingle()
+        Result.Scale = ReadSingle()
+        Result.CollisionObjectIndex = ReadInteger()
+        Result.DataIndex = ReadInteger()
+        Result.SkinInstanceIndex = ReadInteger()
+        Result.MaterialCount = ReadUInteger()
+        For k = 0 To Result.MaterialCount - 1
+            Result.MaterialNameIndex.Add(ReadInteger())
         Next
-        For m = 0 To I.MaterialCount - 1
-            I.MaterialExtraDataIndex.Add(ReadInteger())
+        For m = 0 To Result.MaterialCount - 1
+            Result.MaterialExtraDataIndex.Add(ReadInteger())
         Next
-        I.ActiveMaterialIndex = ReadInteger()
-        I.DirtyFlag = ReadByte()
+        Result.ActiveMaterialIndex = ReadInteger()
+        Result.DirtyFlag = ReadByte()
         ' There are always exactly two property indices. WriteNiTriShape writes PropertyIndex(0)
         ' and PropertyIndex(1), so the list must hold at least two.
-        I.PropertyIndex.Add(ReadInteger())
-        I.PropertyIndex.Add(ReadInteger())
-        Return I
+        Result.PropertyIndex.Add(ReadInteger())
+        Result.PropertyIndex.Add(ReadInteger())
+        Return Result
     End Function
     ''' <summary>
     ''' Each per-vertex array is read only when its flag byte is 1, and it then has VertexCount
     ''' entries. Example: VertexCount 10 with vertices present takes 120 bytes of positions.
     ''' </summary>
     Private Function GetNiTriShapeData() As clsNiTriShapeData
-        Dim I As clsNiTriShapeData
+        Dim Result As clsNiTriShapeData
         Dim j As Integer
         Dim k As Integer
         Dim m As Integer
@@ -496,119 +496,119 @@ Public Class clsNifFile
         Dim t As Integer
         Dim u As Integer
         Dim v As Integer
-        Dim w As List(Of clsTexCoord)
-        Dim y As clsTexCoord
-        Dim ac As clsMatchGroup
-        I = New clsNiTriShapeData
-        I.Unknown1 = ReadUInteger()
-        I.VertexCount = ReadUShort()
-        I.KeepFlags = ReadByte()
-        I.CompressFlags = ReadByte()
-        I.HasVertices = ReadByte()
-        If I.HasVertices = 1 Then
-            For j = 0 To I.VertexCount - 1
+        Dim NewUVSet As List(Of clsTexCoord)
+        Dim NewTexCoord As clsTexCoord
+        Dim NewMatchGroup As clsMatchGroup
+        Result = New clsNiTriShapeData
+        Result.Unknown1 = ReadUInteger()
+        Result.VertexCount = ReadUShort()
+        Result.KeepFlags = ReadByte()
+        Result.CompressFlags = ReadByte()
+        Result.HasVertices = ReadByte()
+        If Result.HasVertices = 1 Then
+            For j = 0 To Result.VertexCount - 1
                 Dim NewVector3 As New clsVector3
                 NewVector3.X = ReadSingle
                 NewVector3.Y = ReadSingle
                 NewVector3.Z = ReadSingle
-                I.Vertices.Add(NewVector3)
+                Result.Vertices.Add(NewVector3)
             Next
         End If
-        I.UVSetCount = ReadUShort()
-        I.Unknown2 = ReadUInteger()
-        I.HasNormals = ReadByte()
+        Result.UVSetCount = ReadUShort()
+        Result.Unknown2 = ReadUInteger()
+        Result.HasNormals = ReadByte()
         ' Tangents and binormals follow the normals and share the HasNormals flag; they have no
         ' flag of their own. Example: VertexCount 10 gives 3 × 10 × 12 = 360 bytes here.
-        If I.HasNormals = 1 Then
-            For k = 0 To I.VertexCount - 1
+        If Result.HasNormals = 1 Then
+            For k = 0 To Result.VertexCount - 1
                 Dim NewVector3 As New clsVector3
                 NewVector3.X = ReadSingle
                 NewVector3.Y = ReadSingle
                 NewVector3.Z = ReadSingle
-                I.Normals.Add(NewVector3)
+                Result.Normals.Add(NewVector3)
             Next
-            For m = 0 To I.VertexCount - 1
+            For m = 0 To Result.VertexCount - 1
                 Dim NewVector3 As New clsVector3
                 NewVector3.X = ReadSingle
                 NewVector3.Y = ReadSingle
                 NewVector3.Z = ReadSingle
-                I.Tangents.Add(NewVector3)
+                Result.Tangents.Add(NewVector3)
             Next
-            For n = 0 To I.VertexCount - 1
+            For n = 0 To Result.VertexCount - 1
                 Dim NewVector3 As New clsVector3
                 NewVector3.X = ReadSingle
                 NewVector3.Y = ReadSingle
                 NewVector3.Z = ReadSingle
-                I.BiNormals.Add(NewVector3)
+                Result.BiNormals.Add(NewVector3)
             Next
         End If
-        I.Center.X = ReadSingle()
-        I.Center.Y = ReadSingle()
-        I.Center.Z = ReadSingle()
-        I.Radius = ReadSingle()
-        I.HasVertexColors = ReadByte()
-        If I.HasVertexColors = 1 Then
-            For o = 0 To I.VertexCount - 1
+        Result.Center.X = ReadSingle()
+        Result.Center.Y = ReadSingle()
+        Result.Center.Z = ReadSingle()
+        Result.Radius = ReadSingle()
+        Result.HasVertexColors = ReadByte()
+        If Result.HasVertexColors = 1 Then
+            For o = 0 To Result.VertexCount - 1
                 Dim NewColor4 As New clsColor4
                 NewColor4.R = ReadSingle
                 NewColor4.G = ReadSingle
                 NewColor4.B = ReadSingle
                 NewColor4.A = ReadSingle
-                I.VertexColors.Add(NewColor4)
+                Result.VertexColors.Add(NewColor4)
             Next
         End If
         ' Exactly one UV set of VertexCount U,V pairs is read, whatever UVSetCount holds.
         ' WriteNiTriShapeData writes the same single set, so the two must change together.
         For p = 0 To 0
-            w = New List(Of clsTexCoord)
-            For q = 0 To I.VertexCount - 1
-                y = New clsTexCoord
-                y.U = ReadSingle
-                y.V = ReadSingle
-                w.Add(y)
+            NewUVSet = New List(Of clsTexCoord)
+            For q = 0 To Result.VertexCount - 1
+                NewTexCoord = New clsTexCoord
+                NewTexCoord.U = ReadSingle
+                NewTexCoord.V = ReadSingle
+                NewUVSet.Add(NewTexCoord)
             Next
-            I.UVSets.Add(w)
+            Result.UVSets.Add(NewUVSet)
         Next
-        I.ConsistencyType = ReadUShort()
-        I.AdditionalDataIndex = ReadInteger()
-        I.TriangleCount = ReadUShort()
+        Result.ConsistencyType = ReadUShort()
+        Result.AdditionalDataIndex = ReadInteger()
+        Result.TriangleCount = ReadUShort()
         ' TrianglePointCount is stored but does not size the triangle list. When HasTriangles is
         ' 1, TriangleCount triangles of three ushorts, 6 bytes each, are read.
-        I.TrianglePointCount = ReadUInteger()
-        I.HasTriangles = ReadByte()
-        If I.HasTriangles = 1 Then
-            For t = 0 To I.TriangleCount - 1
+        Result.TrianglePointCount = ReadUInteger()
+        Result.HasTriangles = ReadByte()
+        If Result.HasTriangles = 1 Then
+            For t = 0 To Result.TriangleCount - 1
                 Dim NewTri As New clsTriangle
                 NewTri.P1 = ReadUShort
                 NewTri.P2 = ReadUShort
                 NewTri.P3 = ReadUShort
-                I.Triangles.Add(NewTri)
+                Result.Triangles.Add(NewTri)
             Next
         End If
         ' Each match group carries its own count, followed by that many vertex indices.
-        I.MatchGroupCount = ReadUShort
-        For u = 0 To I.MatchGroupCount - 1
-            ac = New clsMatchGroup
-            ac.VertexCount = ReadUShort
-            For v = 0 To ac.VertexCount - 1
-                ac.VertexIndices.Add(ReadUShort)
+        Result.MatchGroupCount = ReadUShort
+        For u = 0 To Result.MatchGroupCount - 1
+            NewMatchGroup = New clsMatchGroup
+            NewMatchGroup.VertexCount = ReadUShort
+            For v = 0 To NewMatchGroup.VertexCount - 1
+                NewMatchGroup.VertexIndices.Add(ReadUShort)
             Next
-            I.MatchGroup.Add(ac)
+            Result.MatchGroup.Add(NewMatchGroup)
         Next
-        Return I
+        Return Result
     End Function
     Private Function GetNiSkinInstance() As clsNiSkinInstance
-        Dim I As clsNiSkinInstance
+        Dim Result As clsNiSkinInstance
         Dim j As Integer
-        I = New clsNiSkinInstance
-        I.DataIndex = ReadInteger()
-        I.SkinPartitionIndex = ReadInteger()
-        I.SkeletonRootIndex = ReadInteger()
-        I.BoneCount = ReadUInteger()
-        For j = 0 To I.BoneCount - 1
-            I.BoneIndices.Add(ReadInteger())
+        Result = New clsNiSkinInstance
+        Result.DataIndex = ReadInteger()
+        Result.SkinPartitionIndex = ReadInteger()
+        Result.SkeletonRootIndex = ReadInteger()
+        Result.BoneCount = ReadUInteger()
+        For j = 0 To Result.BoneCount - 1
+            Result.BoneIndices.Add(ReadInteger())
         Next
-        Return I
+        Return Result
     End Function
     ''' <summary>
     ''' Per-bone data is present only when HasVertexWeights is 1. Otherwise Bones stays empty while
@@ -617,176 +617,176 @@ Public Class clsNifFile
     ''' weight, 6 bytes per pair.
     ''' </summary>
     Private Function GetNiSkinData() As clsNiSkinData
-        Dim I As clsNiSkinData
+        Dim Result As clsNiSkinData
         Dim j As Integer
         Dim k As Integer
-        Dim m As clsSkinData
-        Dim o As clsVertexWeight
-        I = New clsNiSkinData
+        Dim NewBone As clsSkinData
+        Dim NewVertexWeight As clsVertexWeight
+        Result = New clsNiSkinData
         ' The order here is rotation, translation, scale, while the node blocks store translation
         ' first.
-        I.SkinTransform.Rotation.X1 = ReadSingle()
-        I.SkinTransform.Rotation.Y1 = ReadSingle()
-        I.SkinTransform.Rotation.Z1 = ReadSingle()
-        I.SkinTransform.Rotation.X2 = ReadSingle()
-        I.SkinTransform.Rotation.Y2 = ReadSingle()
-        I.SkinTransform.Rotation.Z2 = ReadSingle()
-        I.SkinTransform.Rotation.X3 = ReadSingle()
-        I.SkinTransform.Rotation.Y3 = ReadSingle()
-        I.SkinTransform.Rotation.Z3 = ReadSingle()
-        I.SkinTransform.Translation.X = ReadSingle()
-        I.SkinTransform.Translation.Y = ReadSingle()
-        I.SkinTransform.Translation.Z = ReadSingle()
-        I.SkinTransform.Scale = ReadSingle()
-        I.BoneCount = ReadUInteger()
-        I.HasVertexWeights = ReadByte()
-        If I.HasVertexWeights = 1 Then
-            For j = 0 To I.BoneCount - 1
-                m = New clsSkinData
-                m.SkinTransForm.Rotation.X1 = ReadSingle()
-                m.SkinTransForm.Rotation.Y1 = ReadSingle()
-                m.SkinTransForm.Rotation.Z1 = ReadSingle()
-                m.SkinTransForm.Rotation.X2 = ReadSingle()
-                m.SkinTransForm.Rotation.Y2 = ReadSingle()
-                m.SkinTransForm.Rotation.Z2 = ReadSingle()
-                m.SkinTransForm.Rotation.X3 = ReadSingle()
-                m.SkinTransForm.Rotation.Y3 = ReadSingle()
-                m.SkinTransForm.Rotation.Z3 = ReadSingle()
-                m.SkinTransForm.Translation.X = ReadSingle()
-                m.SkinTransForm.Translation.Y = ReadSingle()
-                m.SkinTransForm.Translation.Z = ReadSingle()
-                m.SkinTransForm.Scale = ReadSingle()
-                m.BoundingSphereOffset.X = ReadSingle()
-                m.BoundingSphereOffset.Y = ReadSingle()
-                m.BoundingSphereOffset.Z = ReadSingle()
-                m.BoundingSphereRadius = ReadSingle()
-                m.VertexCount = ReadUShort()
-                For k = 0 To m.VertexCount - 1
-                    o = New clsVertexWeight
-                    o.Index = ReadUShort()
-                    o.Weight = ReadSingle()
-                    m.VertexWeights.Add(o)
+        Result.SkinTransform.Rotation.X1 = ReadSingle()
+        Result.SkinTransform.Rotation.Y1 = ReadSingle()
+        Result.SkinTransform.Rotation.Z1 = ReadSingle()
+        Result.SkinTransform.Rotation.X2 = ReadSingle()
+        Result.SkinTransform.Rotation.Y2 = ReadSingle()
+        Result.SkinTransform.Rotation.Z2 = ReadSingle()
+        Result.SkinTransform.Rotation.X3 = ReadSingle()
+        Result.SkinTransform.Rotation.Y3 = ReadSingle()
+        Result.SkinTransform.Rotation.Z3 = ReadSingle()
+        Result.SkinTransform.Translation.X = ReadSingle()
+        Result.SkinTransform.Translation.Y = ReadSingle()
+        Result.SkinTransform.Translation.Z = ReadSingle()
+        Result.SkinTransform.Scale = ReadSingle()
+        Result.BoneCount = ReadUInteger()
+        Result.HasVertexWeights = ReadByte()
+        If Result.HasVertexWeights = 1 Then
+            For j = 0 To Result.BoneCount - 1
+                NewBone = New clsSkinData
+                NewBone.SkinTransForm.Rotation.X1 = ReadSingle()
+                NewBone.SkinTransForm.Rotation.Y1 = ReadSingle()
+                NewBone.SkinTransForm.Rotation.Z1 = ReadSingle()
+                NewBone.SkinTransForm.Rotation.X2 = ReadSingle()
+                NewBone.SkinTransForm.Rotation.Y2 = ReadSingle()
+                NewBone.SkinTransForm.Rotation.Z2 = ReadSingle()
+                NewBone.SkinTransForm.Rotation.X3 = ReadSingle()
+                NewBone.SkinTransForm.Rotation.Y3 = ReadSingle()
+                NewBone.SkinTransForm.Rotation.Z3 = ReadSingle()
+                NewBone.SkinTransForm.Translation.X = ReadSingle()
+                NewBone.SkinTransForm.Translation.Y = ReadSingle()
+                NewBone.SkinTransForm.Translation.Z = ReadSingle()
+                NewBone.SkinTransForm.Scale = ReadSingle()
+                NewBone.BoundingSphereOffset.X = ReadSingle()
+                NewBone.BoundingSphereOffset.Y = ReadSingle()
+                NewBone.BoundingSphereOffset.Z = ReadSingle()
+                NewBone.BoundingSphereRadius = ReadSingle()
+                NewBone.VertexCount = ReadUShort()
+                For k = 0 To NewBone.VertexCount - 1
+                    NewVertexWeight = New clsVertexWeight
+                    NewVertexWeight.Index = ReadUShort()
+                    NewVertexWeight.Weight = ReadSingle()
+                    NewBone.VertexWeights.Add(NewVertexWeight)
                 Next
-                I.Bones.Add(m)
+                Result.Bones.Add(NewBone)
             Next
         End If
-        Return I
+        Return Result
     End Function
     Private Function GetNiSkinPartition() As clsNiSkinPartition
-        Dim I As clsNiSkinPartition
+        Dim Result As clsNiSkinPartition
         Dim j As Integer
 
-        I = New clsNiSkinPartition
-        I.SkinPartitionBlockCount = ReadUInteger()
-        For j = 0 To I.SkinPartitionBlockCount - 1
-            I.SkinPartitionBlocks.Add(GetSkinPartitionBlock)
+        Result = New clsNiSkinPartition
+        Result.SkinPartitionBlockCount = ReadUInteger()
+        For j = 0 To Result.SkinPartitionBlockCount - 1
+            Result.SkinPartitionBlocks.Add(GetSkinPartitionBlock)
         Next
-        Return I
+        Return Result
     End Function
 
     Private Function GetBSLightingShaderProperty() As clsBSLightingShaderProperty
-        Dim I As clsBSLightingShaderProperty
+        Dim Result As clsBSLightingShaderProperty
         Dim j As Integer
 
-        I = New clsBSLightingShaderProperty
-        I.SkyrimShaderType = ReadInteger()
-        I.NameIndex = ReadUInteger()
-        I.ExtraDataListCount = ReadUInteger()
-        For j = 0 To I.ExtraDataListCount - 1
-            I.ExtraDataListIndex.Add(ReadInteger())
+        Result = New clsBSLightingShaderProperty
+        Result.SkyrimShaderType = ReadInteger()
+        Result.NameIndex = ReadUInteger()
+        Result.ExtraDataListCount = ReadUInteger()
+        For j = 0 To Result.ExtraDataListCount - 1
+            Result.ExtraDataListIndex.Add(ReadInteger())
         Next
-        I.ControllerIndex = ReadInteger()
-        I.ShaderFlag1 = ReadUInteger
-        I.ShaderFlag2 = ReadUInteger
-        I.TextureTranslation.U = ReadSingle()
-        I.TextureTranslation.V = ReadSingle()
-        I.TextureRepeat.U = ReadSingle()
-        I.TextureRepeat.V = ReadSingle()
-        I.TextureSetIndex = ReadInteger()
-        I.EmissiveColor.R = ReadSingle()
-        I.EmissiveColor.G = ReadSingle()
-        I.EmissiveColor.B = ReadSingle()
-        I.EmissiveSaturation = ReadSingle()
-        I.Unknown1 = ReadUInteger()
-        I.Alpha = ReadSingle()
-        I.Unknown2 = ReadSingle()
-        I.Glossiness = ReadSingle()
-        I.SpecularColor.R = ReadSingle()
-        I.SpecularColor.G = ReadSingle()
-        I.SpecularColor.B = ReadSingle()
-        I.SpecularStrength = ReadSingle()
-        I.LightingEffect1 = ReadSingle()
-        I.LightingEffect2 = ReadSingle()
+        Result.ControllerIndex = ReadInteger()
+        Result.ShaderFlag1 = ReadUInteger
+        Result.ShaderFlag2 = ReadUInteger
+        Result.TextureTranslation.U = ReadSingle()
+        Result.TextureTranslation.V = ReadSingle()
+        Result.TextureRepeat.U = ReadSingle()
+        Result.TextureRepeat.V = ReadSingle()
+        Result.TextureSetIndex = ReadInteger()
+        Result.EmissiveColor.R = ReadSingle()
+        Result.EmissiveColor.G = ReadSingle()
+        Result.EmissiveColor.B = ReadSingle()
+        Result.EmissiveSaturation = ReadSingle()
+        Result.Unknown1 = ReadUInteger()
+        Result.Alpha = ReadSingle()
+        Result.Unknown2 = ReadSingle()
+        Result.Glossiness = ReadSingle()
+        Result.SpecularColor.R = ReadSingle()
+        Result.SpecularColor.G = ReadSingle()
+        Result.SpecularColor.B = ReadSingle()
+        Result.SpecularStrength = ReadSingle()
+        Result.LightingEffect1 = ReadSingle()
+        Result.LightingEffect2 = ReadSingle()
 
         ' The trailing fields depend on SkyrimShaderType. A type not listed here ends the block
         ' after LightingEffect2. WriteBSLightingShaderProperty has the same cases, so a new type
         ' must be added to both. Example: type 16 adds 7 singles, which is 28 bytes.
-        Select Case I.SkyrimShaderType
+        Select Case Result.SkyrimShaderType
             Case 1
-                I.T1EnvironmentMapStrength = ReadSingle()
+                Result.T1EnvironmentMapStrength = ReadSingle()
             Case 5
-                I.T5Unknown.X = ReadSingle()
-                I.T5Unknown.Y = ReadSingle()
-                I.T5Unknown.Z = ReadSingle()
+                Result.T5Unknown.X = ReadSingle()
+                Result.T5Unknown.Y = ReadSingle()
+                Result.T5Unknown.Z = ReadSingle()
             Case 6
-                I.T6Unknown.R = ReadSingle()
-                I.T6Unknown.G = ReadSingle()
-                I.T6Unknown.B = ReadSingle()
+                Result.T6Unknown.R = ReadSingle()
+                Result.T6Unknown.G = ReadSingle()
+                Result.T6Unknown.B = ReadSingle()
             Case 7
-                I.T7Unknown.Add(ReadSingle())
-                I.T7Unknown.Add(ReadSingle())
+                Result.T7Unknown.Add(ReadSingle())
+                Result.T7Unknown.Add(ReadSingle())
             Case 11
-                I.T11Unknown1 = ReadSingle()
-                I.T11Unknown2.R = ReadSingle()
-                I.T11Unknown2.G = ReadSingle()
-                I.T11Unknown2.B = ReadSingle()
+                Result.T11Unknown1 = ReadSingle()
+                Result.T11Unknown2.R = ReadSingle()
+                Result.T11Unknown2.G = ReadSingle()
+                Result.T11Unknown2.B = ReadSingle()
             Case 14
-                I.T14Unknown.X = ReadSingle()
-                I.T14Unknown.Y = ReadSingle()
-                I.T14Unknown.Z = ReadSingle()
-                I.T14Unknown.W = ReadSingle()
+                Result.T14Unknown.X = ReadSingle()
+                Result.T14Unknown.Y = ReadSingle()
+                Result.T14Unknown.Z = ReadSingle()
+                Result.T14Unknown.W = ReadSingle()
             Case 16
-                I.T16EyeCubemapScale = ReadSingle()
-                I.T16LeftEyeReflectionCenter.X = ReadSingle()
-                I.T16LeftEyeReflectionCenter.Y = ReadSingle()
-                I.T16LeftEyeReflectionCenter.Z = ReadSingle()
-                I.T16RightEyeReflectionCenter.X = ReadSingle()
-                I.T16RightEyeReflectionCenter.Y = ReadSingle()
-                I.T16RightEyeReflectionCenter.Z = ReadSingle()
+                Result.T16EyeCubemapScale = ReadSingle()
+                Result.T16LeftEyeReflectionCenter.X = ReadSingle()
+                Result.T16LeftEyeReflectionCenter.Y = ReadSingle()
+                Result.T16LeftEyeReflectionCenter.Z = ReadSingle()
+                Result.T16RightEyeReflectionCenter.X = ReadSingle()
+                Result.T16RightEyeReflectionCenter.Y = ReadSingle()
+                Result.T16RightEyeReflectionCenter.Z = ReadSingle()
         End Select
 
-        Return I
+        Return Result
     End Function
 
     ''' <summary>
     ''' TextureCount is a signed 4-byte count. Each texture path is a string with a 4-byte length.
     ''' </summary>
     Private Function GetBSShaderTextureSet() As clsBSShaderTextureSet
-        Dim I As clsBSShaderTextureSet
+        Dim Result As clsBSShaderTextureSet
         Dim j As Integer
 
-        I = New clsBSShaderTextureSet
-        I.TextureCount = ReadInteger()
-        For j = 0 To I.TextureCount - 1
-            I.Textures.Add(ReadString)
+        Result = New clsBSShaderTextureSet
+        Result.TextureCount = ReadInteger()
+        For j = 0 To Result.TextureCount - 1
+            Result.Textures.Add(ReadString)
         Next
-        Return I
+        Return Result
     End Function
     Private Function GetNiAlphaProperty() As clsNiAlphaProperty
-        Dim I As clsNiAlphaProperty
+        Dim Result As clsNiAlphaProperty
         Dim j As Integer
 
-        I = New clsNiAlphaProperty
-        I.NameIndex = ReadUInteger()
-        I.ExtraDataListCount = ReadUInteger()
-        For j = 0 To I.ExtraDataListCount - 1
-            I.ExtraDataListIndex.Add(ReadInteger())
+        Result = New clsNiAlphaProperty
+        Result.NameIndex = ReadUInteger()
+        Result.ExtraDataListCount = ReadUInteger()
+        For j = 0 To Result.ExtraDataListCount - 1
+            Result.ExtraDataListIndex.Add(ReadInteger())
         Next
-        I.ControllerIndex = ReadInteger()
-        I.Flags = ReadUShort()
-        I.Threshold = ReadByte()
+        Result.ControllerIndex = ReadInteger()
+        Result.Flags = ReadUShort()
+        Result.Threshold = ReadByte()
 
-        Return I
+        Return Result
     End Function
 
     ''' <summary>
@@ -794,27 +794,27 @@ Public Class clsNifFile
     ''' of a ushort flag and a body-part type, 4 bytes per partition.
     ''' </summary>
     Private Function GetBSDismemberSkinInstance() As clsBSDismemberSkinInstance
-        Dim I As clsBSDismemberSkinInstance
+        Dim Result As clsBSDismemberSkinInstance
         Dim j As Integer
         Dim k As Integer
-        Dim m As clsPartition
+        Dim NewPartition As clsPartition
 
-        I = New clsBSDismemberSkinInstance
-        I.DataIndex = ReadInteger()
-        I.SkinPartitionIndex = ReadInteger()
-        I.SkeletonRootIndex = ReadInteger()
-        I.BoneCount = ReadUInteger()
-        For j = 0 To I.BoneCount - 1
-            I.BoneIndices.Add(ReadInteger())
+        Result = New clsBSDismemberSkinInstance
+        Result.DataIndex = ReadInteger()
+        Result.SkinPartitionIndex = ReadInteger()
+        Result.SkeletonRootIndex = ReadInteger()
+        Result.BoneCount = ReadUInteger()
+        For j = 0 To Result.BoneCount - 1
+            Result.BoneIndices.Add(ReadInteger())
         Next
-        I.PartitionCount = ReadInteger()
-        For k = 0 To I.PartitionCount - 1
-            m = New clsPartition
-            m.BSPartFlag = ReadUShort()
-            m.BSDismemberBodyPartType = ReadUShort()
-            I.Partitions.Add(m)
+        Result.PartitionCount = ReadInteger()
+        For k = 0 To Result.PartitionCount - 1
+            NewPartition = New clsPartition
+            NewPartition.BSPartFlag = ReadUShort()
+            NewPartition.BSDismemberBodyPartType = ReadUShort()
+            Result.Partitions.Add(NewPartition)
         Next
-        Return I
+        Return Result
     End Function
 
     ''' <summary>
@@ -822,20 +822,20 @@ Public Class clsNifFile
     ''' byte.
     ''' </summary>
     Private Function GetNiAdditionalGeometryData() As clsNiAdditionalGeometryData
-        Dim I As clsNiAdditionalGeometryData
+        Dim Result As clsNiAdditionalGeometryData
         Dim j As Integer
         Dim k As Integer
-        I = New clsNiAdditionalGeometryData
-        I.VertexCount = ReadUShort()
-        I.BlockInfoCount = ReadUInteger()
-        For j = 0 To I.BlockInfoCount - 1
-            I.BlockInfos.Add(GetAdditionalDataInfo)
+        Result = New clsNiAdditionalGeometryData
+        Result.VertexCount = ReadUShort()
+        Result.BlockInfoCount = ReadUInteger()
+        For j = 0 To Result.BlockInfoCount - 1
+            Result.BlockInfos.Add(GetAdditionalDataInfo)
         Next
-        I.BlockCount = ReadInteger()
-        For k = 0 To I.BlockCount - 1
-            I.Blocks.Add(GetAdditionalDataBlock)
+        Result.BlockCount = ReadInteger()
+        For k = 0 To Result.BlockCount - 1
+            Result.Blocks.Add(GetAdditionalDataBlock)
         Next
-        Return I
+        Return Result
     End Function
 #End Region
 #Region "Write Nif"
@@ -1370,11 +1370,11 @@ Public Class clsNifFile
     ''' parsed model.
     ''' </summary>
     Public Function GetNif(ByVal SourceFileName As String) As clsNif
-        Dim I As clsNif
+        Dim Result As clsNif
         Dim j As Integer
-        Dim k As String
+        Dim BlockType As String
 
-        I = New clsNif
+        Result = New clsNif
         ' Retry opens the file again in a loop. Cancel runs End, which stops the whole application
         ' at once and does not return to the caller.
         Do
@@ -1398,88 +1398,88 @@ Public Class clsNifFile
         ' The stream is closed once the footer has been read, or when a read fails on the way.
         ' UpdateHeadStructure then runs on the parsed object with the stream already closed.
         Try
-            I.NiHeader = GetNiHeader()
-            For j = 0 To I.NiHeader.BlockCount - 1
-                k = I.NiHeader.BlockTypes(I.NiHeader.BlockTypeIndices(j))
-                Select Case k
+            Result.NiHeader = GetNiHeader()
+            For j = 0 To Result.NiHeader.BlockCount - 1
+                BlockType = Result.NiHeader.BlockTypes(Result.NiHeader.BlockTypeIndices(j))
+                Select Case BlockType
                     Case "BSFadeNode"
-                        I.NiObjects.Add(GetBSFadeNode())
+                        Result.NiObjects.Add(GetBSFadeNode())
                     Case "NiNode"
-                        I.NiObjects.Add(GetNiNode())
+                        Result.NiObjects.Add(GetNiNode())
                     Case "NiTriShape"
-                        I.NiObjects.Add(GetNiTriShape())
+                        Result.NiObjects.Add(GetNiTriShape())
                     Case "NiTriShapeData"
-                        I.NiObjects.Add(GetNiTriShapeData())
+                        Result.NiObjects.Add(GetNiTriShapeData())
                     Case "NiSkinInstance"
-                        I.NiObjects.Add(GetNiSkinInstance())
+                        Result.NiObjects.Add(GetNiSkinInstance())
                     Case "NiSkinData"
-                        I.NiObjects.Add(GetNiSkinData())
+                        Result.NiObjects.Add(GetNiSkinData())
                     Case "NiSkinPartition"
-                        I.NiObjects.Add(GetNiSkinPartition())
+                        Result.NiObjects.Add(GetNiSkinPartition())
                     Case "BSLightingShaderProperty"
-                        I.NiObjects.Add(GetBSLightingShaderProperty())
+                        Result.NiObjects.Add(GetBSLightingShaderProperty())
                     Case "BSShaderTextureSet"
-                        I.NiObjects.Add(GetBSShaderTextureSet())
+                        Result.NiObjects.Add(GetBSShaderTextureSet())
                     Case "NiAlphaProperty"
-                        I.NiObjects.Add(GetNiAlphaProperty())
+                        Result.NiObjects.Add(GetNiAlphaProperty())
                     Case "BSDismemberSkinInstance"
-                        I.NiObjects.Add(GetBSDismemberSkinInstance())
+                        Result.NiObjects.Add(GetBSDismemberSkinInstance())
                     Case "NiAdditionalGeometryData"
-                        I.NiObjects.Add(GetNiAdditionalGeometryData())
+                        Result.NiObjects.Add(GetNiAdditionalGeometryData())
                 End Select
             Next
-            I.NiFooter = GetNiFooter()
+            Result.NiFooter = GetNiFooter()
         Finally
             NifStream.Close()
         End Try
-        I.UpdateHeadStructure()
-        Return I
+        Result.UpdateHeadStructure()
+        Return Result
     End Function
     ''' <summary>
     ''' This is the same parse as the file overload, run over a MemoryStream on the caller's array,
     ''' so there is no open or retry step.
     ''' </summary>
     Public Function GetNif(ByVal RAWNifData As Byte()) As clsNif
-        Dim I As clsNif
+        Dim Result As clsNif
         Dim j As Integer
-        Dim k As String
+        Dim BlockType As String
 
-        I = New clsNif
+        Result = New clsNif
         NifStream = New MemoryStream(RAWNifData)
-        I.NiHeader = GetNiHeader()
-        For j = 0 To I.NiHeader.BlockCount - 1
-            k = I.NiHeader.BlockTypes(I.NiHeader.BlockTypeIndices(j))
-            Select Case k
+        Result.NiHeader = GetNiHeader()
+        For j = 0 To Result.NiHeader.BlockCount - 1
+            BlockType = Result.NiHeader.BlockTypes(Result.NiHeader.BlockTypeIndices(j))
+            Select Case BlockType
                 Case "BSFadeNode"
-                    I.NiObjects.Add(GetBSFadeNode())
+                    Result.NiObjects.Add(GetBSFadeNode())
                 Case "NiNode"
-                    I.NiObjects.Add(GetNiNode())
+                    Result.NiObjects.Add(GetNiNode())
                 Case "NiTriShape"
-                    I.NiObjects.Add(GetNiTriShape())
+                    Result.NiObjects.Add(GetNiTriShape())
                 Case "NiTriShapeData"
-                    I.NiObjects.Add(GetNiTriShapeData())
+                    Result.NiObjects.Add(GetNiTriShapeData())
                 Case "NiSkinInstance"
-                    I.NiObjects.Add(GetNiSkinInstance())
+                    Result.NiObjects.Add(GetNiSkinInstance())
                 Case "NiSkinData"
-                    I.NiObjects.Add(GetNiSkinData())
+                    Result.NiObjects.Add(GetNiSkinData())
                 Case "NiSkinPartition"
-                    I.NiObjects.Add(GetNiSkinPartition())
+                    Result.NiObjects.Add(GetNiSkinPartition())
                 Case "BSLightingShaderProperty"
-                    I.NiObjects.Add(GetBSLightingShaderProperty())
+                    Result.NiObjects.Add(GetBSLightingShaderProperty())
                 Case "BSShaderTextureSet"
-                    I.NiObjects.Add(GetBSShaderTextureSet())
+                    Result.NiObjects.Add(GetBSShaderTextureSet())
                 Case "NiAlphaProperty"
-                    I.NiObjects.Add(GetNiAlphaProperty())
+                    Result.NiObjects.Add(GetNiAlphaProperty())
                 Case "BSDismemberSkinInstance"
-                    I.NiObjects.Add(GetBSDismemberSkinInstance())
+                    Result.NiObjects.Add(GetBSDismemberSkinInstance())
                 Case "NiAdditionalGeometryData"
-                    I.NiObjects.Add(GetNiAdditionalGeometryData())
+                    Result.NiObjects.Add(GetNiAdditionalGeometryData())
             End Select
         Next
-        I.NiFooter = GetNiFooter()
+        Result.NiFooter = GetNiFooter()
         NifStream.Close()
-        I.UpdateHeadStructure()
-        Return I
+        Result.UpdateHeadStructure()
+        Return Result
     End Function
 
     ''' <summary>
@@ -1490,7 +1490,7 @@ Public Class clsNifFile
     ''' </summary>
     Public Sub WriteNif(ByVal SourceNif As clsNif, ByVal TargetFileName As String)
         Dim j As Integer
-        Dim k As Object
+        Dim BlockType As Object
 
         ' FileMode.Create truncates an existing file before anything is written.
         NifStream = File.Open(TargetFileName, FileMode.Create, FileAccess.Write)
@@ -1499,30 +1499,30 @@ Public Class clsNifFile
             For j = 0 To SourceNif.NiObjects.Count - 1
                 ' Type is read late bound, and the object is handed to the typed writer by implicit
                 ' conversion, so Type must name the class the object really is.
-                k = SourceNif.NiObjects(j).Type
-                If k = "BSFadeNode" Then
+                BlockType = SourceNif.NiObjects(j).Type
+                If BlockType = "BSFadeNode" Then
                     WriteBSFadeNode(SourceNif.NiObjects(j))
-                ElseIf k = "NiNode" Then
+                ElseIf BlockType = "NiNode" Then
                     WriteNiNode(SourceNif.NiObjects(j))
-                ElseIf k = "NiTriShape" Then
+                ElseIf BlockType = "NiTriShape" Then
                     WriteNiTriShape(SourceNif.NiObjects(j))
-                ElseIf k = "NiTriShapeData" Then
+                ElseIf BlockType = "NiTriShapeData" Then
                     WriteNiTriShapeData(SourceNif.NiObjects(j))
-                ElseIf k = "NiSkinInstance" Then
+                ElseIf BlockType = "NiSkinInstance" Then
                     WriteNiSkinInstance(SourceNif.NiObjects(j))
-                ElseIf k = "NiSkinData" Then
+                ElseIf BlockType = "NiSkinData" Then
                     WriteNiSkinData(SourceNif.NiObjects(j))
-                ElseIf k = "NiSkinPartition" Then
+                ElseIf BlockType = "NiSkinPartition" Then
                     WriteNiSkinPartition(SourceNif.NiObjects(j))
-                ElseIf k = "BSLightingShaderProperty" Then
+                ElseIf BlockType = "BSLightingShaderProperty" Then
                     WriteBSLightingShaderProperty(SourceNif.NiObjects(j))
-                ElseIf k = "BSShaderTextureSet" Then
+                ElseIf BlockType = "BSShaderTextureSet" Then
                     WriteBSShaderTextureSet(SourceNif.NiObjects(j))
-                ElseIf k = "NiAlphaProperty" Then
+                ElseIf BlockType = "NiAlphaProperty" Then
                     WriteNiAlphaProperty(SourceNif.NiObjects(j))
-                ElseIf k = "BSDismemberSkinInstance" Then
+                ElseIf BlockType = "BSDismemberSkinInstance" Then
                     WriteBSDismemberSkinInstance(SourceNif.NiObjects(j))
-                ElseIf k = "NiAdditionalGeometryData" Then
+                ElseIf BlockType = "NiAdditionalGeometryData" Then
                     WriteNiAdditionalGeometryData(SourceNif.NiObjects(j))
                 End If
             Next
