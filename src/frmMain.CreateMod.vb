@@ -133,7 +133,7 @@ Partial Public Class frmMain
         Next
 
         SetComboField(NewNPC, "RNAM", cboInfoRace, RACEs)
-        SetComboField(NewNPC, "CNAM", cboInfoClass, CLASls)
+        SetComboField(NewNPC, "CNAM", cboInfoClass, CLASes)
         SetComboField(NewNPC, "VTCK", cboInfoVoice, VTYPs)
         SetComboField(NewNPC, "ZNAM", cboInfoCombatStyle, CSTYs)
         SetComboField(NewNPC, "DOFT", cboInfoDefaultOutfit, OTFTs)
@@ -252,7 +252,6 @@ Partial Public Class frmMain
         Dim NewNif As clsNif
         Dim TempNif As clsNif
         Dim lpIndex As Integer
-        Dim lpCounter As Integer
         Dim InitialHaircolor As clsColor3
 
         NewNPCFormIDs = GetHeadPartFormIDs(NewNPC)
@@ -680,7 +679,7 @@ Partial Public Class frmMain
     ''' </summary>
     Public Function GetHeadPartFormIDs(SourceNPC As clsRecord) As clsHeadPartFormIDs
         Dim lpIndex1 As Integer
-        Dim Temp As String
+        Dim PartName As String
 
 
         GetHeadPartFormIDs = New clsHeadPartFormIDs
@@ -697,20 +696,20 @@ Partial Public Class frmMain
                         ' above &H7FFFFFFF.
                         .RaceFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
                     Case "PNAM"
-                        Temp = GetValue(HDPTs, CUInt(SourceNPC.Fields(lpIndex1).Data))
+                        PartName = GetValue(HDPTs, CUInt(SourceNPC.Fields(lpIndex1).Data))
                         ' Order matters here. "HairLine" is excluded first so hairline parts are
                         ' not taken as hair, and a name matching several words goes to the first
                         ' match. Matching is case-sensitive, a name matching none is ignored, and
                         ' a later PNAM of the same kind overwrites an earlier one.
-                        If Not Temp.Contains("HairLine") And Temp.Contains("Hair") Then
+                        If Not PartName.Contains("HairLine") And PartName.Contains("Hair") Then
                             .HairFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
-                        ElseIf Temp.Contains("Marks") Then
+                        ElseIf PartName.Contains("Marks") Then
                             .MarksFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
-                        ElseIf Temp.Contains("Brows") Then
+                        ElseIf PartName.Contains("Brows") Then
                             .BrowsFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
-                        ElseIf Temp.Contains("Eyes") Then
+                        ElseIf PartName.Contains("Eyes") Then
                             .EyesFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
-                        ElseIf Temp.Contains("Beard") Or Temp.Contains("Mustache") Then
+                        ElseIf PartName.Contains("Beard") Or PartName.Contains("Mustache") Then
                             .FacialHairFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
                         End If
                     Case "HCLF"

@@ -11,13 +11,13 @@ Partial Public Class frmMain
             tbcNPCDetails.Enabled = False
             Return
         End If
-        Dim sFormID As String = CType(cboNPCs.SelectedItem, String)
+        Dim sEditorID As String = CType(cboNPCs.SelectedItem, String)
 
-        ' The form ID is the text after the first "[" with the last character dropped, so
-        ' "Name [0001A2B3]" gives "0001A2B3". This relies on the item ending in "]". Without a
-        ' "[", IndexOf gives -1 and the whole string loses only its last character.
-        sFormID = sFormID.Substring(sFormID.IndexOf("[") + 1)
-        sFormID = sFormID.Remove(sFormID.Length - 1, 1)
+        ' The editor ID is the text after the first "[" with the last character dropped, so
+        ' "Name [HousecarlWhiterun]" gives "HousecarlWhiterun". This relies on the item ending in
+        ' "]". Without a "[", IndexOf gives -1 and the whole string loses only its last character.
+        sEditorID = sEditorID.Substring(sEditorID.IndexOf("[") + 1)
+        sEditorID = sEditorID.Remove(sEditorID.Length - 1, 1)
 
         ' Every tab is cleared before filling, so fields absent from this record do not keep
         ' the previous NPC's values, and list entries do not pile up.
@@ -29,7 +29,7 @@ Partial Public Class frmMain
         ResetAppearanceUI()
         ResetAIPackUI()
 
-        Dim NPC As clsTES5Mod.clsRecord = GetNPC(sFormID)
+        Dim NPC As clsTES5Mod.clsRecord = GetNPC(sEditorID)
 
         ' Fields are handled in record order. Repeated list fields (SNAM, SPLO, CNTO, PKID,
         ' PNAM) each add or set an entry. For single-value fields the last occurrence wins.
@@ -62,7 +62,7 @@ Partial Public Class frmMain
                     cboInfoRace.SelectedItem = GetValue(RACEs, CType(NPC.Fields.Item(iFieldLoop).Data, UInteger))
                     cboInfoRace.SelectionLength = 0
                 Case "CNAM"
-                    cboInfoClass.SelectedItem = GetValue(CLASls, CType(NPC.Fields.Item(iFieldLoop).Data, UInteger))
+                    cboInfoClass.SelectedItem = GetValue(CLASes, CType(NPC.Fields.Item(iFieldLoop).Data, UInteger))
                     cboInfoClass.SelectionLength = 0
                 Case "VTCK"
                     cboInfoVoice.SelectedItem = GetValue(VTYPs, CType(NPC.Fields.Item(iFieldLoop).Data, UInteger))

@@ -28,13 +28,13 @@ Partial Public Class frmMain
 
         If FileIndex = -1 Then Return Nothing
 
-        Dim MOD1 As New clsTES5ModFile
+        Dim MeshArchive As New clsTES5ModFile
 
 ' Retry reopens the archive from here; Cancel ends the whole program, so a caller never sees this
 ' failure.
 restart:
         Try
-            MOD1.TES5ModStream = File.Open(SkyrimMeshPath, FileMode.Open, FileAccess.Read)
+            MeshArchive.TES5ModStream = File.Open(SkyrimMeshPath, FileMode.Open, FileAccess.Read)
         Catch e As IOException
             If MessageBox.Show(SkyrimMeshPath & vbCrLf & vbCrLf & "Another program has not release this file from use or has not close it after use. You can try again or close the program that is accessing this file.", "File in Use.", MessageBoxButtons.RetryCancel, MessageBoxIcon.Stop, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Retry Then
                 GoTo restart
@@ -44,16 +44,16 @@ restart:
         End Try
 
         ' The entry offset is from the start of the archive file.
-        MOD1.TES5ModStream.Seek(NPCFaceMeshFolder.Files(FileIndex).Offset, SeekOrigin.Begin)
+        MeshArchive.TES5ModStream.Seek(NPCFaceMeshFolder.Files(FileIndex).Offset, SeekOrigin.Begin)
 
         '----------------------------------- HEADER
-        Dim Size As UInt32 = MOD1.ReadUInteger
+        Dim Size As UInt32 = MeshArchive.ReadUInteger
         ' An entry starts with a 4-byte size, and the zlib data fills the rest of the entry, so an
         ' entry of Size 1000 yields 996 compressed bytes.
-        Dim NewNifData() As Byte = MOD1.ReadBytes(NPCFaceMeshFolder.Files(FileIndex).Size - 4)
+        Dim NewNifData() As Byte = MeshArchive.ReadBytes(NPCFaceMeshFolder.Files(FileIndex).Size - 4)
         ' The archive is closed before decompressing, so a decompression error leaves no open
         ' handle.
-        MOD1.TES5ModStream.Close()
+        MeshArchive.TES5ModStream.Close()
 
         ' The bytes must be a zlib stream with its header, which ZlibStream expects, not raw
         ' deflate.

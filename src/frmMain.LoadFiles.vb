@@ -124,7 +124,7 @@ Partial Public Class frmMain
         Dim RACEList As New List(Of clsTES5Mod.clsListItem)
         Dim ITEMList As New List(Of clsTES5Mod.clsListItem)
         Dim PACKList As New List(Of clsTES5Mod.clsListItem)
-        Dim CLASlsList As New List(Of clsTES5Mod.clsListItem)
+        Dim CLASList As New List(Of clsTES5Mod.clsListItem)
         Dim CSTYList As New List(Of clsTES5Mod.clsListItem)
         Dim OTFTList As New List(Of clsTES5Mod.clsListItem)
         Dim TXSTList As New List(Of clsTES5Mod.clsListItem)
@@ -179,10 +179,10 @@ Partial Public Class frmMain
                     bgwLoadESM.ReportProgress(0, "Classes")
                     Dim RecordsIndexed As UInt32 = 0
                     Do While RecordsIndexed < TES5ModGroup.GroupSize - 24
-                        CLASlsList.Add(FileReader.GetGenericListItem())
-                        RecordsIndexed += 24 + CLASlsList.Last.RecordSize
+                        CLASList.Add(FileReader.GetGenericListItem())
+                        RecordsIndexed += 24 + CLASList.Last.RecordSize
                     Loop
-                    CLASlsList.Sort(AddressOf clsTES5Mod.SortListItemName)
+                    CLASList.Sort(AddressOf clsTES5Mod.SortListItemName)
                 Case "PACK"
                     bgwLoadESM.ReportProgress(0, "AI Packs")
                     Dim RecordsIndexed As UInt32 = 0
@@ -257,7 +257,7 @@ Partial Public Class frmMain
 
         ITEMList.Sort(AddressOf clsTES5Mod.SortListItemName)
         ' The order of this array must match the indexes read in bgwLoadESM_RunWorkerCompleted.
-        e.Result = {FileReader, FileRecords, HDPTList, FACTList, CLFMList, VTYPList, RACEList, ITEMList, PACKList, CLASlsList, CSTYList, OTFTList, TXSTList, SPELList}
+        e.Result = {FileReader, FileRecords, HDPTList, FACTList, CLFMList, VTYPList, RACEList, ITEMList, PACKList, CLASList, CSTYList, OTFTList, TXSTList, SPELList}
     End Sub
 
     Private Sub bgwLoadESM_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles bgwLoadESM.ProgressChanged
@@ -277,7 +277,7 @@ Partial Public Class frmMain
         RACEs = e.Result(6)
         ITEMs = e.Result(7)
         PACKs = e.Result(8)
-        CLASls = e.Result(9)
+        CLASes = e.Result(9)
         CSTYs = e.Result(10)
         OTFTs = e.Result(11)
         TXSTs = e.Result(12)

@@ -109,7 +109,7 @@ Partial Public Class frmMain
         Dim lTXSTToList As List(Of clsTES5Mod.clsListItem)
         Dim lFolder As clsTES5Mod.clsBSAFolder
         Dim lStringEntries As List(Of clsTES5Mod.clsString)
-        Dim lFaceCatologSort As List(Of String)
+        Dim lNPCNames As List(Of String)
 
         ' This local shadows the form's FaceCatalog. The form field is only set on the UI thread
         ' once the worker completes.
@@ -121,7 +121,7 @@ Partial Public Class frmMain
         Dim lID As String
         Dim lACBS As Int32
         Dim lRNAM As Int32
-        Dim lNAM As UInt32
+        Dim lPNAM As UInt32
         Dim lHCLF As UInt32
         Dim lFTST As UInt32
 
@@ -177,12 +177,12 @@ Partial Public Class frmMain
                     For j = 0 To lNPCs(i).Fields.Count - 1
                         Select Case lNPCs(i).Fields(j).FieldType
                             Case "PNAM"
-                                lNAM = lNPCs(i).Fields(j).Data
+                                lPNAM = lNPCs(i).Fields(j).Data
                                 ' The Exist checks make the first NPC seen with each value the one
                                 ' whose lID is stored. Hair colours are keyed by race only,
                                 ' without lACBS.
-                                If Not FaceCatalog.PartExist(lRNAM, lACBS, lNAM, GetValue(lHDPTToList, lNAM)) Then
-                                    FaceCatalog.AddPart(lRNAM, lACBS, lNAM, lID, GetValue(lHDPTToList, lNAM))
+                                If Not FaceCatalog.PartExist(lRNAM, lACBS, lPNAM, GetValue(lHDPTToList, lPNAM)) Then
+                                    FaceCatalog.AddPart(lRNAM, lACBS, lPNAM, lID, GetValue(lHDPTToList, lPNAM))
                                 End If
                             Case "HCLF"
                                 lHCLF = lNPCs(i).Fields(j).Data
@@ -200,7 +200,7 @@ Partial Public Class frmMain
             End If
         Next
 
-        lFaceCatologSort = New List(Of String)
+        lNPCNames = New List(Of String)
         For i = 0 To lNPCs.Count - 1
             ' The name list covers every NPC, not only those with face meshes. An NPC is listed
             ' only if it has both a FULL and an EDID field.
@@ -213,16 +213,16 @@ Partial Public Class frmMain
                     lEDID = lNPCs(i).Fields(j).Data
                 End If
                 If (lName <> "") And (lEDID <> "") Then
-                    lFaceCatologSort.Add(lName & " [" & lEDID & "]")
+                    lNPCNames.Add(lName & " [" & lEDID & "]")
                     Exit For
                 End If
             Next
         Next
 
         ' Sort uses the default string comparer, which is culture-sensitive.
-        lFaceCatologSort.Sort()
+        lNPCNames.Sort()
 
-        e.Result = {FaceCatalog, lFaceCatologSort}
+        e.Result = {FaceCatalog, lNPCNames}
     End Sub
 
     Private Sub bgwCatalogFaces_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgwCatalogFaces.RunWorkerCompleted

@@ -200,8 +200,8 @@ Partial Public Class frmMain
 
         cboInfoClass.Items.Clear()
         cboInfoClass.Items.Add("--NONE--")
-        For i As Integer = 0 To CLASls.Count - 1
-            cboInfoClass.Items.Add(CLASls(i).Value)
+        For i As Integer = 0 To CLASes.Count - 1
+            cboInfoClass.Items.Add(CLASes(i).Value)
         Next
 
         cboInfoVoice.Items.Clear()

@@ -134,7 +134,7 @@ Partial Public Class frmMain
     Public RACEs As List(Of clsTES5Mod.clsListItem)
     Public ITEMs As List(Of clsTES5Mod.clsListItem)
     Public PACKs As List(Of clsTES5Mod.clsListItem)
-    Public CLASls As List(Of clsTES5Mod.clsListItem)
+    Public CLASes As List(Of clsTES5Mod.clsListItem)
     Public CSTYs As List(Of clsTES5Mod.clsListItem)
     Public OTFTs As List(Of clsTES5Mod.clsListItem)
     Public TXSTs As List(Of clsTES5Mod.clsListItem)
