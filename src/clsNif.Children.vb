@@ -12,19 +12,19 @@ Partial Public Class clsNif
         If ChildOffset < Target.ChildCount Then
             TargetIndex = CUInt(Target.ChildrenIndex(ChildOffset))
         Else
-            Dim Indices = GetAllBlockIndices(Target, False)
-            Indices.Sort()
-            TargetIndex = Indices.Item(Indices.Count - 1) + 1
+            Dim BranchIndices = GetAllBlockIndices(Target, False)
+            BranchIndices.Sort()
+            TargetIndex = BranchIndices.Item(BranchIndices.Count - 1) + 1
         End If
 
-        Dim Indices2 = SourceNif.GetAllBlockIndices(Source, False)
+        Dim SourceIndices = SourceNif.GetAllBlockIndices(Source, False)
         ' The Ignore block is left out of the copy.
-        Indices2.Remove(Ignore)
+        SourceIndices.Remove(Ignore)
 
         Dim NewBlocks As New List(Of Object)
 
-        For i = 0 To Indices2.Count - 1
-            NewBlocks.Add(SourceNif.NiObjects(CInt(Indices2.Item(i))).Clone)
+        For i = 0 To SourceIndices.Count - 1
+            NewBlocks.Add(SourceNif.NiObjects(CInt(SourceIndices.Item(i))).Clone)
         Next
         UpdateStringList(SourceNif, NewBlocks)
 

@@ -20,8 +20,7 @@ Partial Public Class clsNif
             TempObjectList.Add(Source)
         End If
 
-        Dim TempList As List(Of UInt32)
-        Dim TempList2 As List(Of UInt32)
+        Dim ChildrenIndices As List(Of UInt32)
 
         ' Source is late-bound, so a misspelled member fails only at runtime. Types not listed
         ' here add no strings, and their links are not followed.
@@ -125,12 +124,12 @@ Partial Public Class clsNif
                 If Exhaustive Then
                     'Skeleton Root
                     If Source.SkeletonRootIndex > -1 Then
-                        TempList2 = GetAllChildrenIndices(NiObjects(Source.SkeletonRootIndex))
+                        ChildrenIndices = GetAllChildrenIndices(NiObjects(Source.SkeletonRootIndex))
                         ' This skips the skeleton root when this skin instance lies inside the
                         ' root's own subtree. In that case the walk already came down through that
                         ' root. IndexOf returns -1 if Source is not in NiObjects, and converting
                         ' -1 to UInt32 throws, so Source must be one of NiObjects.
-                        If Not TempList2.Contains(CType(NiObjects.IndexOf(Source), UInt32)) Then
+                        If Not ChildrenIndices.Contains(CType(NiObjects.IndexOf(Source), UInt32)) Then
                             Result.AddRange(GetStrings(NiObjects(Source.SkeletonRootIndex), Exhaustive))
                         End If
                     End If
@@ -138,11 +137,11 @@ Partial Public Class clsNif
                     'Bones
                     If Source.BoneCount > 0 Then
                         For i As Integer = 0 To Source.BoneCount - 1
-                            TempList2 = GetAllChildrenIndices(NiObjects(Source.BoneIndices(i)))
+                            ChildrenIndices = GetAllChildrenIndices(NiObjects(Source.BoneIndices(i)))
                             ' Each bone's subtree is rebuilt on every pass. A bone that was
                             ' already walked under the skeleton root still returns empty through
                             ' the visited check.
-                            If Not TempList2.Contains(CType(NiObjects.IndexOf(Source), UInt32)) Then
+                            If Not ChildrenIndices.Contains(CType(NiObjects.IndexOf(Source), UInt32)) Then
                                 Result.AddRange(GetStrings(NiObjects(Source.BoneIndices(i)), Exhaustive))
                             End If
                         Next
@@ -202,8 +201,8 @@ Partial Public Class clsNif
                 If Exhaustive Then
                     'Skeleton Root
                     If Source.SkeletonRootIndex > -1 Then
-                        TempList = GetAllChildrenIndices(NiObjects(Source.SkeletonRootIndex))
-                        If Not TempList.Contains(CType(NiObjects.IndexOf(Source), UInt32)) Then
+                        ChildrenIndices = GetAllChildrenIndices(NiObjects(Source.SkeletonRootIndex))
+                        If Not ChildrenIndices.Contains(CType(NiObjects.IndexOf(Source), UInt32)) Then
                             Result.AddRange(GetStrings(NiObjects(Source.SkeletonRootIndex), Exhaustive))
                         End If
                     End If
@@ -211,8 +210,8 @@ Partial Public Class clsNif
                     'Bones
                     If Source.BoneCount > 0 Then
                         For i As Integer = 0 To Source.BoneCount - 1
-                            TempList = GetAllChildrenIndices(NiObjects(Source.BoneIndices(i)))
-                            If Not TempList.Contains(CType(NiObjects.IndexOf(Source), UInt32)) Then
+                            ChildrenIndices = GetAllChildrenIndices(NiObjects(Source.BoneIndices(i)))
+                            If Not ChildrenIndices.Contains(CType(NiObjects.IndexOf(Source), UInt32)) Then
                                 Result.AddRange(GetStrings(NiObjects(Source.BoneIndices(i)), Exhaustive))
                             End If
                         Next

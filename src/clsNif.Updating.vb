@@ -28,11 +28,9 @@ Partial Public Class clsNif
                     UpdateIndex(SourceList(n).DataIndex, 0, Displacement)
 
                     UpdateIndex(SourceList(n).SkinInstanceIndex, 0, Displacement)
-                    Dim temp As Integer = 0
                     ' Only property slots 0 and 1 are shifted.
-                    UpdateIndex(SourceList(n).PropertyIndex(temp), 0, Displacement)
-                    temp = 1
-                    UpdateIndex(SourceList(n).PropertyIndex(temp), 0, Displacement)
+                    UpdateIndex(SourceList(n).PropertyIndex(0), 0, Displacement)
+                    UpdateIndex(SourceList(n).PropertyIndex(1), 0, Displacement)
 
 
                 Case "clsNiTriShapeData"

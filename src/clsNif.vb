@@ -206,8 +206,8 @@ Partial Public Class clsNif
     Dim NewShape As clsNiTriShape = NewPart.Clone
     ' The clone still holds indices into the source file's block list. They are reset first and
     ' only set again as each new child block is appended.
-    NewShape.DataIndex = CInt(-1)
-    NewShape.SkinInstanceIndex = CInt(-1)
+    NewShape.DataIndex = -1
+    NewShape.SkinInstanceIndex = -1
     NewShape.PropertyIndex.Clear()
     NiObjects.Add(NewShape)
     NiHeader.Strings.Add(NewPartName)
@@ -228,7 +228,7 @@ Partial Public Class clsNif
     'add the actual shape
     If NewPartStructure.Shape IsNot Nothing Then
       Dim NewShapeData As clsNiTriShapeData = NewPartStructure.Shape.Clone
-      NewShapeData.AdditionalDataIndex = CInt(-1)
+      NewShapeData.AdditionalDataIndex = -1
       NiObjects.Add(NewShapeData)
       NewShape.DataIndex = CInt(ObjectIndex)
       ObjectIndex += 1
@@ -245,9 +245,9 @@ Partial Public Class clsNif
     'add skin instance (skeleton root is -1 until it is set below)
     If NewPartStructure.Skin IsNot Nothing Then
       Dim NewSkinInstance As clsNiSkinInstance = NewPartStructure.Skin.Clone
-      NewSkinInstance.DataIndex = CInt(-1)
-      NewSkinInstance.SkinPartitionIndex = CInt(-1)
-      NewSkinInstance.SkeletonRootIndex = CInt(-1)
+      NewSkinInstance.DataIndex = -1
+      NewSkinInstance.SkinPartitionIndex = -1
+      NewSkinInstance.SkeletonRootIndex = -1
       NewSkinInstance.BoneCount = 0
       NewSkinInstance.BoneIndices.Clear()
       NiObjects.Add(NewSkinInstance)
@@ -298,9 +298,9 @@ Partial Public Class clsNif
     'basically the skeleton root should be the tree's root
     If NewPartStructure.BSkin IsNot Nothing Then
       Dim NewSkinInstance As clsBSDismemberSkinInstance = NewPartStructure.BSkin.Clone
-      NewSkinInstance.DataIndex = CInt(-1)
-      NewSkinInstance.SkinPartitionIndex = CInt(-1)
-      NewSkinInstance.SkeletonRootIndex = CInt(-1)
+      NewSkinInstance.DataIndex = -1
+      NewSkinInstance.SkinPartitionIndex = -1
+      NewSkinInstance.SkeletonRootIndex = -1
       NewSkinInstance.BoneCount = 0
       NewSkinInstance.BoneIndices.Clear()
       NiObjects.Add(NewSkinInstance)
@@ -345,7 +345,7 @@ Partial Public Class clsNif
     'if texture index is flagged, distinguish between existing (-1: use existing) and new texture (-2: new texture)
     If NewPartStructure.Shader IsNot Nothing Then
       Dim NewShaderProperty As clsBSLightingShaderProperty = NewPartStructure.Shader.Clone
-      NewShaderProperty.TextureSetIndex = CInt(-1)
+      NewShaderProperty.TextureSetIndex = -1
       NiObjects.Add(NewShaderProperty)
       NewShape.PropertyIndex.Add(CInt(ObjectIndex))
       ObjectIndex += 1
@@ -387,7 +387,7 @@ Partial Public Class clsNif
     ' gives [shader, -1], and a shape with neither shader nor alpha gives [-1, -1]. A shape with
     ' both keeps exactly two entries.
     Do Until NewShape.PropertyIndex.Count >= 2
-      NewShape.PropertyIndex.Add(CInt(-1))
+      NewShape.PropertyIndex.Add(-1)
     Loop
   End Sub
 

@@ -264,7 +264,6 @@ Public Class clsTES5ModFile
         TES5ModStream.WriteByte(10)
     End Sub
     Public Sub WriteZString(ByVal Target As String)
-        Dim OutputBytes() As Byte = BitConverter.GetBytes(Convert.ToInt32(Target.Length))
         For I As Integer = 0 To Target.Length - 1 Step 1
             TES5ModStream.WriteByte(Convert.ToByte(Target(I)))
         Next
@@ -360,10 +359,10 @@ Public Class clsTES5ModFile
             TES5ModStream.Read(Data, 0, Result.RecordSize)
         End If
         Dim CurrentPosition As UInt32 = 0
-        Dim CompressedData As New IO.MemoryStream(Data)
+        Dim FieldData As New IO.MemoryStream(Data)
         Dim CurrentField As clsField
         While CurrentPosition < DecodedSize
-            CurrentField = ReadGenericField(CompressedData)
+            CurrentField = ReadGenericField(FieldData)
             If CurrentField.FieldType = "EDID" Then
                 Result.Value = CurrentField.Data
                 Exit While
@@ -397,9 +396,9 @@ Public Class clsTES5ModFile
             TES5ModStream.Read(Data, 0, Result.RecordSize)
         End If
         Dim CurrentPosition As UInt32 = 0
-        Dim CompressedData As New IO.MemoryStream(Data)
+        Dim FieldData As New IO.MemoryStream(Data)
         While CurrentPosition < DecodedSize
-            Result.Fields.Add(ReadGenericField(CompressedData))
+            Result.Fields.Add(ReadGenericField(FieldData))
             CurrentPosition += Result.Fields.Last.GetSize
         End While
         Return Result
@@ -428,9 +427,9 @@ Public Class clsTES5ModFile
             TES5ModStream.Read(Data, 0, CInt(Result.RecordSize))
         End If
         Dim CurrentPosition As UInt32 = 0
-        Dim CompressedData As New IO.MemoryStream(Data)
+        Dim FieldData As New IO.MemoryStream(Data)
         While CurrentPosition < DecodedSize
-            Result.Fields.Add(ReadNPCField(CompressedData))
+            Result.Fields.Add(ReadNPCField(FieldData))
             CurrentPosition += Result.Fields.Last.GetSize
         End While
         Return Result
@@ -521,7 +520,7 @@ Public Class clsTES5ModFile
 
 #Region "Temporary Code"
     Public Sub WriteESPFile(ByVal SourceNPC As clsRecord)
-        Dim Gr As clsGroup
+        Dim NPCGroup As clsGroup
 
         Dim TES4Rec As New clsRecord
         TES4Rec.Type = "TES4"
@@ -551,16 +550,16 @@ Public Class clsTES5ModFile
         TES4Rec.Fields.Last.Size = 8
         TES4Rec.Fields.Last.Data = 0
 
-        Gr = New clsGroup
-        Gr.Type = "GRUP"
-        Gr.GroupSize = SourceNPC.GetSize + Gr.GetSize
-        Gr.Label = "NPC_"
-        Gr.GroupType = 0
-        Gr.Stamp = 0
-        Gr.Version = 0
-        Gr.Unknown = 0
+        NPCGroup = New clsGroup
+        NPCGroup.Type = "GRUP"
+        NPCGroup.GroupSize = SourceNPC.GetSize + NPCGroup.GetSize
+        NPCGroup.Label = "NPC_"
+        NPCGroup.GroupType = 0
+        NPCGroup.Stamp = 0
+        NPCGroup.Version = 0
+        NPCGroup.Unknown = 0
         WriteTES4Record(TES4Rec)
-        WriteGroup(Gr)
+        WriteGroup(NPCGroup)
         WriteNPCRecord(SourceNPC)
     End Sub
 #End Region
