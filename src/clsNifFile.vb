@@ -165,7 +165,7 @@ Public Class clsNifFile
         Dim ByteData As Byte()
         ' The length is written as a signed 4-byte value and read back as unsigned. Both give the
         ' same bytes for any non-negative string length. Each character must also fit in one byte.
-        ByteData = BitConverter.GetBytes(Convert.ToInt32(Target.Length))
+        ByteData = BitConverter.GetBytes(Target.Length)
         NifStream.Write(ByteData, 0, Count:=ByteData.Count)
         For i = 0 To Target.Length - 1
             NifStream.WriteByte(Convert.ToByte(Target.Chars(i)))

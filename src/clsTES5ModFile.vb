@@ -251,7 +251,7 @@ Public Class clsTES5ModFile
         Next
     End Sub
     Public Sub WriteString(ByVal Target As String)
-        Dim OutputBytes() As Byte = BitConverter.GetBytes(Convert.ToInt32(Target.Length))
+        Dim OutputBytes() As Byte = BitConverter.GetBytes(Target.Length)
         TES5ModStream.Write(OutputBytes, 0, OutputBytes.Count)
         For I As Integer = 0 To Target.Length - 1 Step 1
             TES5ModStream.WriteByte(Convert.ToByte(Target(I)))

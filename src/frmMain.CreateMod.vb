@@ -27,7 +27,7 @@ Partial Public Class frmMain
             If CurrentNPC.Fields(lpIndex).FieldType = "EDID" Then
                 ' The first EDID field gives the default file name. If there is none, the dialog
                 ' keeps its previous name.
-                sfdSave.FileName = CStr(CurrentNPC.Fields(lpIndex).Data & ".esp")
+                sfdSave.FileName = CurrentNPC.Fields(lpIndex).Data & ".esp"
                 Exit For
             End If
         Next
@@ -678,44 +678,44 @@ Partial Public Class frmMain
     ''' the callers compare with -1.
     ''' </summary>
     Public Function GetHeadPartFormIDs(SourceNPC As clsRecord) As clsHeadPartFormIDs
-        Dim lpIndex1 As Integer
+        Dim lpIndex As Integer
         Dim PartName As String
 
 
         GetHeadPartFormIDs = New clsHeadPartFormIDs
         With GetHeadPartFormIDs
-            For lpIndex1 = 0 To SourceNPC.Fields.Count - 1
-                Select Case SourceNPC.Fields(lpIndex1).FieldType
+            For lpIndex = 0 To SourceNPC.Fields.Count - 1
+                Select Case SourceNPC.Fields(lpIndex).FieldType
                     Case "ACBS"
                         ' Gender is bit 0 of the first four bytes of ACBS, so Data must hold at
                         ' least 4 bytes. For example, flags &H00000001 give True and &H00000040
                         ' give False.
-                        .Gender = (BitConverter.ToInt32(CType(SourceNPC.Fields(lpIndex1).Data, Byte()), 0) And &H1) <> 0
+                        .Gender = (BitConverter.ToInt32(CType(SourceNPC.Fields(lpIndex).Data, Byte()), 0) And &H1) <> 0
                     Case "RNAM"
                         ' IDs are held as Integer, and CInt raises OverflowException for a value
                         ' above &H7FFFFFFF.
-                        .RaceFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
+                        .RaceFormID = CInt(SourceNPC.Fields(lpIndex).Data)
                     Case "PNAM"
-                        PartName = GetValue(HDPTs, CUInt(SourceNPC.Fields(lpIndex1).Data))
+                        PartName = GetValue(HDPTs, CUInt(SourceNPC.Fields(lpIndex).Data))
                         ' Order matters here. "HairLine" is excluded first so hairline parts are
                         ' not taken as hair, and a name matching several words goes to the first
                         ' match. Matching is case-sensitive, a name matching none is ignored, and
                         ' a later PNAM of the same kind overwrites an earlier one.
                         If Not PartName.Contains("HairLine") And PartName.Contains("Hair") Then
-                            .HairFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
+                            .HairFormID = CInt(SourceNPC.Fields(lpIndex).Data)
                         ElseIf PartName.Contains("Marks") Then
-                            .MarksFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
+                            .MarksFormID = CInt(SourceNPC.Fields(lpIndex).Data)
                         ElseIf PartName.Contains("Brows") Then
-                            .BrowsFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
+                            .BrowsFormID = CInt(SourceNPC.Fields(lpIndex).Data)
                         ElseIf PartName.Contains("Eyes") Then
-                            .EyesFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
+                            .EyesFormID = CInt(SourceNPC.Fields(lpIndex).Data)
                         ElseIf PartName.Contains("Beard") Or PartName.Contains("Mustache") Then
-                            .FacialHairFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
+                            .FacialHairFormID = CInt(SourceNPC.Fields(lpIndex).Data)
                         End If
                     Case "HCLF"
-                        .HairColorFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
+                        .HairColorFormID = CInt(SourceNPC.Fields(lpIndex).Data)
                     Case "FTST"
-                        .ComplexionFormID = CInt(SourceNPC.Fields(lpIndex1).Data)
+                        .ComplexionFormID = CInt(SourceNPC.Fields(lpIndex).Data)
                 End Select
             Next
         End With
