@@ -92,11 +92,11 @@ Public Class clsNifFile
     ''' </summary>
     Private Function ReadString() As String
         Dim Length As UInteger
-        Dim B(4) As Byte
+        Dim TempByte(4) As Byte
 
         ReadString = ""
-        ReadExact(B, 4)
-        Length = BitConverter.ToUInt32(B, 0)
+        ReadExact(TempByte, 4)
+        Length = BitConverter.ToUInt32(TempByte, 0)
         For i As Integer = 0 To Length - 1
             ReadString += Convert.ToChar(ReadRawByte())
         Next

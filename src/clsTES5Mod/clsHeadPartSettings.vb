@@ -27,13 +27,13 @@ Namespace clsTES5Mod
             For i As Integer = 0 To SourceMesh.PropertyIndex.Count - 1
                 If SourceMesh.PropertyIndex(i) > -1 Then
                     If TypeOf SourceNif.NiObjects(SourceMesh.PropertyIndex(i)) Is clsBSLightingShaderProperty Then
-                        Dim ShaderProp10 As clsBSLightingShaderProperty = DirectCast(SourceNif.NiObjects(SourceMesh.PropertyIndex(i)), clsBSLightingShaderProperty)
-                        ShaderFlags1 = ShaderProp10.ShaderFlag1
-                        ShaderFlags2 = ShaderProp10.ShaderFlag2
+                        Dim shaderProp As clsBSLightingShaderProperty = DirectCast(SourceNif.NiObjects(SourceMesh.PropertyIndex(i)), clsBSLightingShaderProperty)
+                        ShaderFlags1 = shaderProp.ShaderFlag1
+                        ShaderFlags2 = shaderProp.ShaderFlag2
                         ' When the shader has no color, Color keeps its earlier value, so running
                         ' this again on another part can leave the previous tint.
-                        If ShaderProp10.T6Unknown IsNot Nothing Then 'Has been tested to be the Hair/FacialHair color used for Tint Mask 2
-                            Color = ShaderProp10.T6Unknown
+                        If shaderProp.T6Unknown IsNot Nothing Then 'Has been tested to be the Hair/FacialHair color used for Tint Mask 2
+                            Color = shaderProp.T6Unknown
                         End If
 
                     ElseIf TypeOf SourceNif.NiObjects(SourceMesh.PropertyIndex(i)) Is clsNiAlphaProperty Then
